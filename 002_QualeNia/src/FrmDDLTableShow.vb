@@ -1,0 +1,45 @@
+Imports System.Windows.Forms
+Imports QualeNia.Ixdato.DatabaseDesigner.Core
+
+Public Class FrmDDLTableShow
+
+    Private Table As DbTable
+
+    Public Sub ShowMe(ByVal SelectedTable As DbTable)
+        Table = SelectedTable
+        MySQL_DDL.Text = Table.GenerateDDL()
+        Me.ShowDialog()
+    End Sub
+
+    Public Sub ShowMe(ByVal DDL As String)
+        MySQL_DDL.Text = DDL
+        Me.ShowDialog()
+    End Sub
+
+    Private Sub FrmDDLShow_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        MySQL_DDL.Styler = New Style_MySql
+        WindowHeaderDarkMode1.Apply()
+    End Sub
+
+    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
+        ' Rebuilt from the table on every toggle, so unchecking drops the FK statements and
+        ' rechecking does not append them twice. Table is set only by ShowMe(DbTable).
+        MySQL_DDL.Text = Table.GenerateDDL()
+
+        If CheckBox1.Checked = True Then
+            Dim FkDdl = Table.GenerateForeignKeyDDL()
+
+            MySQL_DDL.Text &= Environment.NewLine & String.Join(Environment.NewLine, FkDdl)
+        End If
+
+    End Sub
+
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        ' Clipboard.SetText throws when given empty text.
+        Clipboard.SetText(MySQL_DDL.Text)
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Me.Close()
+    End Sub
+End Class
