@@ -285,11 +285,11 @@ Public Class DbTableVisual
         _flashStartTime = DateTime.Now
         _isFlashing = True
     End Sub
-    Public Function GetColumnAnchorPoint(columnIndex As Integer, preferLeft As Boolean) As SKPoint
+    Public Function GetColumnAnchorPoint(columnIndex As Integer, isLeft As Boolean) As SKPoint
         ' 22 equals RowHeight, and 22 \ 2 = 11 is the row's vertical middle. For example, column 2
         ' gives PositionY + 28 + 44 + 11.
         Dim cy = Table.PositionY + HeaderHeight + (columnIndex * 22) + (22 \ 2)
-        Dim cx = If(preferLeft, Table.PositionX, Table.PositionX + Table.VisualWidth)
+        Dim cx = If(isLeft, Table.PositionX, Table.PositionX + Table.VisualWidth)
         Return New SKPoint(cx, cy)
     End Function
 

@@ -978,4 +978,10 @@ Public Class MainControl
 
 #End Region
 
+    Private Sub TsbShowHideGrid_Click(sender As Object, e As EventArgs) Handles TsbShowHideGrid.Click
+        _showGrid = Not _showGrid
+        TsbShowHideGrid.Checked = _showGrid
+
+        InvalidateAllPanels(_skControl)
+    End Sub
 End Class
