@@ -13,4 +13,11 @@ Public Class DbWaypoint
 
     Public Property Position As SKPoint
 
+    Public Function Clone() As DbWaypoint
+        Return New DbWaypoint With {
+            .IsSelected = Me.IsSelected,
+            .Position = Me.Position
+        }
+    End Function
+
 End Class

@@ -255,7 +255,7 @@ Partial Public Class MainControl
         Dim ctrlPressed = My.Computer.Keyboard.CtrlKeyDown
 
         ' collapse / expand flow container
-        For Each container In _project.FlowContainers
+        For Each container As FlowContainer In _project.FlowContainers
             If HitTestFlowContainerHeader(container, worldPos) Then
                 SaveUndoState(_project)
                 If Not container.IsCollapsed Then
@@ -277,7 +277,7 @@ Partial Public Class MainControl
         Next
 
         ' remove flow connection on double-click
-        For Each container In _project.FlowContainers
+        For Each container As FlowContainer In _project.FlowContainers
             For Each graph In container.Graphs
                 ' Only the first connection hit is removed per double-click.
                 For i = graph.Connections.Count - 1 To 0 Step -1
@@ -328,10 +328,10 @@ Partial Public Class MainControl
                     Dim fromTable = GetTableById(rel.FromTableId, _project)
                     Dim toTable = GetTableById(rel.ToTableId, _project)
                     If fromTable Is Nothing OrElse toTable Is Nothing Then Return
-                    Dim fromPoint As SKPoint = If(rel.FromSide = SideEnum.Left,
+                    Dim fromPoint As SKPoint = If(rel.FromSide = RelationSide.Left,
                       GetColumnLeftPoint(fromTable, rel.FromColumnIndex),
                       GetColumnRightPoint(fromTable, rel.FromColumnIndex))
-                    Dim toPoint As SKPoint = If(rel.ToSide = SideEnum.Left,
+                    Dim toPoint As SKPoint = If(rel.ToSide = RelationSide.Left,
                       GetColumnLeftPoint(toTable, rel.ToColumnIndex),
                       GetColumnRightPoint(toTable, rel.ToColumnIndex))
                     Dim pathPoints As New List(Of SKPoint)

@@ -6,9 +6,6 @@ Partial Public Class MainControl
     Inherits System.Windows.Forms.UserControl
 
 
-    Private Const ContainerResizeHandle As Single = 10
-    Private Const NoteResizeHandle As Single = 15
-    Private Const ZoneBoxSize As Single = 12
 
 
 
@@ -91,7 +88,7 @@ Partial Public Class MainControl
                     Dim hitContainer As FlowContainer = Nothing
 
                     ' Check containers (top-most first)
-                    For Each container In _project.FlowContainers
+                    For Each container As FlowContainer In _project.FlowContainers
 
                         If HitTestFlowContainer(container, world) Then
 
@@ -186,7 +183,7 @@ Partial Public Class MainControl
                 ' CONTAINER RESIZE HIT TEST
                 ' ===============================
 
-                For Each container In _project.FlowContainers
+                For Each container As FlowContainer In _project.FlowContainers
                     ' Collapsed containers have no resize corners. Within one container, resize is
                     ' checked before the header, and one container is fully checked before the
                     ' next.
@@ -294,7 +291,7 @@ Partial Public Class MainControl
                 ' 1) FLOW NODE HIT TEST
                 ' ================================
                 ' Ищем ТОП-ленд над всеми контейнерами и графами
-                For Each container In _project.FlowContainers
+                For Each container As FlowContainer In _project.FlowContainers
 
                     For Each graph In container.Graphs
 
@@ -334,7 +331,7 @@ Partial Public Class MainControl
                 If hitNode IsNot Nothing Then
 
                     ' ===== выбрать родительский контейнер/граф для блока свойств ======
-                    For Each container In _project.FlowContainers
+                    For Each container As FlowContainer In _project.FlowContainers
                         For Each g In container.Graphs
                             If g Is hitGraph Then
                                 _activeFlowContainer = container
@@ -359,7 +356,7 @@ Partial Public Class MainControl
                         ' selection. Ctrl toggles the node instead.
                         If Not hitNode.IsSelected Then
 
-                            For Each container In _project.FlowContainers
+                            For Each container As FlowContainer In _project.FlowContainers
                                 For Each g In container.Graphs
                                     For Each n In g.Nodes
                                         n.IsSelected = False
@@ -753,7 +750,7 @@ Partial Public Class MainControl
                     Dim anyNodeSelected As Boolean = False
 
                     ' --- проверка нодов ---
-                    For Each container In _project.FlowContainers
+                    For Each container As FlowContainer In _project.FlowContainers
                         For Each g In container.Graphs
                             For Each n In g.Nodes
                                 If n.IsSelected Then anyNodeSelected = True
@@ -779,7 +776,7 @@ Partial Public Class MainControl
                     ' --- если хоть что-то выделено → сбрасываем все ---
                     If anyNodeSelected Then
 
-                        For Each container In _project.FlowContainers
+                        For Each container As FlowContainer In _project.FlowContainers
                             container.IsSelected = False
 
                             For Each g In container.Graphs
@@ -813,7 +810,7 @@ Partial Public Class MainControl
 
                 Dim clickedInsideContainer As Boolean = False
 
-                For Each container In _project.FlowContainers
+                For Each container As FlowContainer In _project.FlowContainers
                     If HitTestFlowContainer(container, world) Then
                         clickedInsideContainer = True
                         Exit For
@@ -825,7 +822,7 @@ Partial Public Class MainControl
                 If clickedInsideContainer = False Then
 
                     ' Сбрасываем выделение контейнеров
-                    For Each container In _project.FlowContainers
+                    For Each container As FlowContainer In _project.FlowContainers
                         container.IsSelected = False
                     Next
 

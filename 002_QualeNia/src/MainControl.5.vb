@@ -4,7 +4,6 @@ Imports SkiaSharp.Views.Desktop
 Partial Public Class MainControl
     Inherits System.Windows.Forms.UserControl
 
-    Private Const ZoneBoxSize As Single = 12.0F
 
     ''' <summary>
     ''' Each active drag state returns early with Exit Sub, so the first one that matches wins. The
@@ -180,7 +179,7 @@ Partial Public Class MainControl
                     ' Check of er FlowNodes geselecteerd zijn
                     Dim hasSelectedNodes As Boolean = False
                     ' The search stops at the first selected node found.
-                    For Each container In _project.FlowContainers
+                    For Each container As FlowContainer In _project.FlowContainers
                         For Each graph In container.Graphs
                             For Each node In graph.Nodes
                                 If node.IsSelected Then
@@ -196,7 +195,7 @@ Partial Public Class MainControl
                     ' Verplaats FlowNodes OF FlowContainers (niet beide)
                     If hasSelectedNodes Then
                         ' Verplaats alleen FlowNodes
-                        For Each container In _project.FlowContainers
+                        For Each container As FlowContainer In _project.FlowContainers
                             For Each graph In container.Graphs
                                 For Each node In graph.Nodes
                                     If node.IsSelected Then
@@ -226,7 +225,7 @@ Partial Public Class MainControl
                         Next
                     Else
                         ' Geen nodes geselecteerd, verplaats FlowContainers
-                        For Each container In _project.FlowContainers
+                        For Each container As FlowContainer In _project.FlowContainers
                             If container.IsSelected Then
                                 ' Verplaats alle nodes binnen de container
                                 For Each graph In container.Graphs
@@ -335,7 +334,7 @@ Partial Public Class MainControl
         End If
 
         ' Handle connection hover
-        For Each container In _project.FlowContainers
+        For Each container As FlowContainer In _project.FlowContainers
             For Each graph In container.Graphs
                 For Each c In graph.Connections
                     c.IsHovered = SubsAndFunctions.HitTestFlowConnection(c, worldPos, _project)
@@ -351,7 +350,7 @@ Partial Public Class MainControl
         ' and all three loops then exit.
         _hoverFlowNode = Nothing
         _hoverFlowAnchor = Ixdato.DatabaseDesigner.Core.FlowAnchor.None
-        For Each container In _project.FlowContainers
+        For Each container As FlowContainer In _project.FlowContainers
             For Each graph In container.Graphs
                 For Each node In graph.Nodes
 
@@ -527,7 +526,7 @@ Partial Public Class MainControl
                     '--------------------------------------------------
                     ' FlowContainer hover (resize "handvat")
                     '--------------------------------------------------
-                    For Each container In _project.FlowContainers
+                    For Each container As FlowContainer In _project.FlowContainers
                         ' Collapsed containers never show a resize cursor.
                         If container.IsCollapsed Then Continue For
 

@@ -389,8 +389,7 @@ Partial Public Class MainControl
                 .Text = "Remove Table from Zone",
                 .ZoneColor = SKColors.Black,
                 .Action = Sub()
-                              Dim z As DbZone = tableVisual.Table.Zone
-                              If z IsNot Nothing Then z.Remove(tableVisual.Table)
+                              tableVisual.Table.ZoneId = Nothing
 
                               InvalidateAllPanels(_skControl, _miniMapControl)
                           End Sub
@@ -411,11 +410,7 @@ Partial Public Class MainControl
                     .Text = zref.Name,
                     .ZoneColor = zref.Color,
                     .Action = Sub()
-                                  ' The table is detached from its current zone before it is added
-                                  ' to the chosen zone.
-                                  Dim oldZ As DbZone = tableVisual.Table.Zone
-                                  If oldZ IsNot Nothing Then oldZ.Remove(tableVisual.Table)
-                                  zref.Add(tableVisual.Table)
+                                  tableVisual.Table.ZoneId = zref.Id
                                   InvalidateAllPanels(_skControl, _miniMapControl)
                               End Sub
                 })

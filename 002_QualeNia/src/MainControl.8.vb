@@ -14,7 +14,6 @@ Partial Public Class MainControl
     Inherits System.Windows.Forms.UserControl
 
 #Region "Variable Declaration"
-    Const BaseGridSize As Single = 40
 
 #End Region
 
@@ -658,7 +657,7 @@ Partial Public Class MainControl
         Dim selectedSkColor As New SKColor(PicColorNode.BackColor.R, PicColorNode.BackColor.G, PicColorNode.BackColor.B, 180)
 
         ' Loop through all FlowContainers and their FlowGraphs and FlowNodes
-        For Each container In _project.FlowContainers
+        For Each container As FlowContainer In _project.FlowContainers
             For Each graph In container.Graphs
                 For Each node In graph.Nodes
                     ' Update the color only for selected FlowNodes or nodes of a selected container
@@ -731,7 +730,7 @@ Partial Public Class MainControl
         Dim selectedSkColor As New SKColor(PicColorNode.BackColor.R, PicColorNode.BackColor.G, PicColorNode.BackColor.B, 180)
 
         ' Loop through all FlowContainers and their FlowGraphs and FlowNodes
-        For Each container In _project.FlowContainers
+        For Each container As FlowContainer In _project.FlowContainers
             For Each graph In container.Graphs
                 For Each node In graph.Nodes
                     ' Update the color only for selected FlowNodes or nodes of a selected container

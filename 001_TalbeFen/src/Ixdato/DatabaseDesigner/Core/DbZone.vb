@@ -34,6 +34,17 @@ Namespace Ixdato.DatabaseDesigner.Core
         ''' </summary>
         Public Property Name As String
 
+        ''' <summary>
+        ''' The copy keeps the original's Id, so tables linked by ZoneId stay in the copied zone.
+        ''' </summary>
+        Public Function Clone() As DbZone
+            Return New DbZone With {
+                .Id = Me.Id,
+                .Name = Me.Name,
+                .Color = Me.Color
+            }
+        End Function
+
     End Class
 #End Region
 

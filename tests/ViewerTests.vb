@@ -1,0 +1,54 @@
+Imports System.Reflection
+Imports TalbeFen
+Imports TalbeFen.Ixdato.DatabaseDesigner.Core
+
+''' <summary>The viewer's start job: FrmMain opens a saved project through MainControl.OpenProject.</summary>
+Public Class ViewerTests
+
+    Friend Shared Function Field(Of T)(owner As Object, name As String) As T
+        Return CType(owner.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(owner), T)
+    End Function
+
+    Private Shared Function SavedProject() As String
+        Dim zone As New DbZone With {.Name = "Sales", .Color = SkiaSharp.SKColors.OrangeRed}
+        Dim customer As New DbTable With {.Name = "customer", .PositionX = 100, .PositionY = 100, .ZoneId = zone.Id}
+        customer.Columns.Add(New DbColumn With {.Name = "id", .DataType = "INT", .IsPrimaryKey = True})
+        Dim order As New DbTable With {.Name = "order", .PositionX = 500, .PositionY = 120}
+        order.Columns.Add(New DbColumn With {.Name = "id", .DataType = "INT", .IsPrimaryKey = True})
+        order.Columns.Add(New DbColumn With {.Name = "customer_id", .DataType = "INT"})
+        Dim project As New DbProject With {.Name = "shop"}
+        project.Tables.AddRange({customer, order})
+        project.Zones.Add(zone)
+        project.Relations.Add(New DbRelation With {.FromTableId = customer.Id, .FromColumnIndex = 0,
+                              .ToTableId = order.Id, .ToColumnIndex = 1, .FromColumn = "id", .ToColumn = "customer_id"})
+        project.Notes.Add(New DbNote With {.X = 50, .Y = 400, .Text = "orders per customer"})
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".viktrdb")
+        DbProjectIO.SaveProject(project, path)
+        Return path
+    End Function
+
+    <Fact>
+    Public Sub OpenProject_LaysOutTablesAndResolvesRelation()
+        Dim ctl As New MainControl()
+        ctl.OpenProject(SavedProject())
+
+        Assert.Equal("shop", ctl._project.Name)
+        Dim tables = Field(Of List(Of DbTableVisual))(ctl, "Tables")
+        Assert.Equal({"customer", "order"}, tables.Select(Function(t) t.Table.Name))
+        Assert.All(tables, Sub(t) Assert.True(t.Table.VisualWidth > 0 AndAlso t.Table.VisualHeight > 0))
+        Assert.Single(Field(Of List(Of DbNote))(ctl, "Notes"))
+        Assert.Equal(ctl._project.Zones(0).Id, ctl._project.Tables(0).ZoneId)
+        Dim path = BuildRelationPath(ctl._project.Relations(0), tables)
+        Assert.NotNull(path)
+        Assert.Equal(tables(0).GetColumnAnchorPoint(0, False), path.Points.First())
+    End Sub
+
+    <Fact>
+    Public Sub OpenProject_RejectsMissingAndNullFiles()
+        Dim missing = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".viktrdb")
+        Assert.Throws(Of FileNotFoundException)(Sub() DbProjectIO.OpenProject(missing))
+        File.WriteAllText(missing, "null")
+        Assert.Throws(Of InvalidDataException)(Sub() DbProjectIO.OpenProject(missing))
+    End Sub
+
+End Class
