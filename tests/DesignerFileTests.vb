@@ -1,0 +1,75 @@
+Imports QualeNia
+Imports QualeNia.Ixdato.DatabaseDesigner.Core
+Imports SkiaSharp
+
+''' <summary>The designer's file jobs: a new tab's empty project, Open Project and Save.</summary>
+Public Class DesignerFileTests
+
+    Private Shared Function ModelWithEveryPart() As DbProject
+        Dim zone As New DbZone With {.Name = "Billing", .Color = SKColors.Teal}
+        Dim table As New DbTable With {.Name = "invoice", .PositionX = 80, .PositionY = 60, .ZoneId = zone.Id}
+        table.Columns.Add(New DbColumn With {.Name = "id", .DataType = "INT", .IsPrimaryKey = True})
+        Dim area As New ZoneBlock With {.Title = "Core", .Position = New SKPoint(10, 20), .BaseRect = New SKRect(0, 0, 400, 300)}
+        area.SubtractRects.Add(New SKRect(40, 40, 120, 100))
+        Dim flow As New FlowContainer With {.Name = "Checkout", .X = 600, .Y = 50, .Width = 300, .Height = 200}
+        Dim project As New DbProject With {.Name = "billing"}
+        project.Tables.Add(table)
+        project.Zones.Add(zone)
+        project.ZoneAreas.Add(area)
+        project.Notes.Add(New DbNote With {.X = 30, .Y = 400, .Text = "paid monthly"})
+        project.FlowContainers.Add(flow)
+        Return project
+    End Function
+
+    Private Shared Function TempFile() As String
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".viktrdb")
+    End Function
+
+    <Fact>
+    Public Sub NewControl_StartsWithAnEmptyCleanProject()
+        Dim ctl As New MainControl()
+        Assert.NotNull(ctl._project)
+        Assert.Empty(ctl._project.Tables)
+        Assert.Empty(ctl._project.ZoneAreas)
+        Assert.False(ctl._project.IsDirty)
+        Assert.Equal("", ctl._project.FilePath)
+    End Sub
+
+    <Fact>
+    Public Sub OpenProject_BringsInEveryPart()
+        Dim file = TempFile()
+        DbProjectIO.SaveProject(ModelWithEveryPart(), file)
+        Dim ctl As New MainControl()
+        ctl.OpenProject(file)
+
+        Assert.Equal(file, ctl._project.FilePath)
+        Assert.Equal("invoice", Assert.Single(ViewerTests.Field(Of List(Of DbTableVisual))(ctl, "Tables")).Table.Name)
+        Assert.Single(ViewerTests.Field(Of List(Of DbNote))(ctl, "Notes"))
+        Assert.Equal(1, ctl.LstTableList.Items.Count)
+        Assert.Equal(1, ctl.LstZoneList.Items.Count)
+        Assert.Equal("Core", Assert.Single(ctl._project.ZoneAreas).Title)
+        Assert.Equal("Checkout", Assert.Single(ctl._project.FlowContainers).Name)
+    End Sub
+
+    <Fact>
+    Public Sub SaveProject_WritesFileClearsDirtyAndReopensTheSame()
+        Dim file = TempFile()
+        Dim ctl As New MainControl()
+        ctl._project = ModelWithEveryPart()
+        ctl._project.FilePath = file
+        ctl._project.IsDirty = True
+
+        Assert.True(ctl.SaveProject())
+        Assert.False(ctl._project.IsDirty)
+        Dim reopened = DbProjectIO.OpenProject(file)
+        Dim area = Assert.Single(reopened.ZoneAreas)
+        Assert.Equal(New SKPoint(10, 20), area.Position)
+        Assert.Equal(New SKRect(0, 0, 400, 300), area.BaseRect)
+        Assert.Equal(New SKRect(40, 40, 120, 100), Assert.Single(area.SubtractRects))
+        Assert.Equal(reopened.Zones(0).Id, reopened.Tables(0).ZoneId)
+        Assert.Equal(SKColors.Teal, reopened.Zones(0).Color)
+        Assert.Equal("paid monthly", reopened.Notes(0).Text)
+        Assert.Equal("Checkout", reopened.FlowContainers(0).Name)
+    End Sub
+
+End Class
