@@ -209,9 +209,6 @@ Partial Public Class FrmAddEditTable
         ElseIf e.SubItem = 2 Then
 
             Dim text As String = e.DisplayText.Trim()
-            If String.Equals(text, "Index", StringComparison.OrdinalIgnoreCase) Then
-                text = "Normal"
-            End If
 
             Dim parsedType As IndexType
             ' Text that does not parse leaves the type unchanged. A primary type can never be
@@ -500,6 +497,10 @@ Partial Public Class FrmAddEditTable
 
         ToolStrip1.BackColor = System.Drawing.Color.FromArgb(30, 30, 30)
         ToolStrip5.BackColor = System.Drawing.Color.FromArgb(30, 30, 30)
+
+        ' Mono sizes a ToolStripTextBox to its text, so the empty name box of a new table would be
+        ' zero wide and could not be clicked; it keeps its designer width (200) instead.
+        TxtTableName.TextBox.MinimumSize = New Size(200, 0)
 
         ' The side panel starts hidden. ToolStripButton2 toggles it.
         SplitContainer1.Panel2Collapsed = True

@@ -260,8 +260,10 @@ Public Class FrmAddFrmSQL
         ' Izņem iekavas no datu tipa (piem. "varchar(255)" -> "VARCHAR")
         Dim openPar = typeDef.IndexOf("("c)
         If openPar > -1 Then
-            ' Length and precision are dropped, so "varchar(255)" becomes "VARCHAR".
+            ' A single number is kept as the length, so "varchar(255)" becomes "VARCHAR" with
+            ' length 255; a list such as "decimal(10,2)" is dropped and leaves the length 0.
             col.DataType = typeDef.Substring(0, openPar).Trim().ToUpper()
+            Integer.TryParse(typeDef.Substring(openPar + 1).TrimEnd(")"c), col.Length)
         Else
             col.DataType = typeDef.Trim().ToUpper()
         End If
@@ -481,6 +483,8 @@ Public Class FrmAddFrmSQL
     Public Function ShowMe() As DbTable
         MySQL_DDL.Styler = New Style_MySql()
         WindowHeaderDarkMode1.Apply()
+        ' The default instance is reused, so an answer from an earlier use must not come back.
+        _answer = Nothing
         ' Both buttons have DialogResult Cancel, so the result of ShowDialog says nothing about
         ' Save. The outcome is carried only by _answer.
         Me.ShowDialog()

@@ -8,6 +8,8 @@ Public Class FrmDDLTableShow
     Public Sub ShowMe(ByVal SelectedTable As DbTable)
         Table = SelectedTable
         MySQL_DDL.Text = Table.GenerateDDL()
+        ' The Include FK's toggle is hidden in the designer; it only has a table on this path.
+        CheckBox1.Visible = True
         Me.ShowDialog()
     End Sub
 

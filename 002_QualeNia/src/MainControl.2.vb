@@ -13,6 +13,9 @@ Partial Public Class MainControl
         KryptonToolStrip2.Renderer = New MySR()
         KryptonToolStrip3.Renderer = New MySR()
         KryptonToolStrip4.Renderer = New MySR()
+        ' Mono sizes a ToolStripTextBox to its text, so the empty search box would be zero wide and
+        ' could not be clicked; it keeps its designer width (200) instead.
+        TxtSearch.TextBox.MinimumSize = New Size(200, 0)
         If DesignMode Then Return
 
         _skControl = New SKControl With {.Dock = DockStyle.Fill, .TabStop = True}
@@ -45,8 +48,9 @@ Partial Public Class MainControl
 
     Public Function HandleShortcut(keyData As Keys) As Boolean
         ' While flow node text is being edited, return False so the text editor keeps shortcuts
-        ' such as Ctrl+C and Delete, instead of the canvas acting on them.
-        If _isPropertyFlowNodeTextEditing Then Return False
+        ' such as Ctrl+C and Delete, instead of the canvas acting on them. The note editor likewise
+        ' keeps its keys (its own handler ends on Ctrl+Enter and cancels on Escape).
+        If _isPropertyFlowNodeTextEditing OrElse _editingNote IsNot Nothing Then Return False
 
         If (keyData And Keys.Control) = Keys.Control Then
             ' Only Control is masked off, so other modifiers stay in the value. Ctrl+Shift+Z

@@ -180,7 +180,7 @@ Partial Public Class MainControl
 
                 ' selected notes
                 For i = Notes.Count - 1 To 0 Step -1
-                    If Notes(i).IsSelected Then Notes.RemoveAt(i)
+                    If Notes(i).IsSelected Then _project.Notes.Remove(Notes(i)) : Notes.RemoveAt(i)
                 Next
 
                 ' flow nodes - per child node deletion
@@ -314,6 +314,7 @@ Partial Public Class MainControl
                     _project.ReplaceTable(tbVisual.Table, editedTable)
                     tbVisual.Table = editedTable
                     tbVisual.RecalculateLayout()
+                    RebuildTablesList(LstTableList, _project)
                     _project.IsDirty = True
                     InvalidateAllPanels(_skControl, _miniMapControl)
                 End If

@@ -843,6 +843,8 @@ Partial Public Class MainControl
 
                         _draggingZone = z
                         _selectedZone = z
+                        ' The zone drag replaces the rubber band started above for an empty-space click.
+                        IsSelecting = False
 
                         ' The grab point inside the zone is kept for the drag.
                         _dragOffset = New SKPoint(

@@ -26,6 +26,8 @@ Partial Public Class MainControl
             Snap(r.Top),
             Snap(r.Right),
             Snap(r.Bottom))
+            ' The cut is drawn in world space; the zone's rectangles are local to its Position.
+            r.Offset(-_cuttingZone.Position.X, -_cuttingZone.Position.Y)
 
             ' Must intersect destination zone
             If Not r.IntersectsWith(_cuttingZone.BaseRect) Then Return
@@ -351,6 +353,7 @@ Partial Public Class MainControl
 
             ' Neu aufbauen (Tabellenbreite, Zone, Positionen etc.)
             RebuildVisualState(_project, Tables, Notes)
+            RebuildTablesList(LstTableList, _project)
 
             _project.IsDirty = True
             InvalidateAllPanels(_skControl, _miniMapControl)

@@ -285,6 +285,8 @@ Partial Public Class MainControl
         _menu.Items.Add(New CanvasMenuItem With {
             .Text = "Show DDL",
             .Action = Sub()
+                          Dim frm As New FrmDDLTableShow()
+                          frm.ShowMe(tableVisual.Table)
                       End Sub
         })
 

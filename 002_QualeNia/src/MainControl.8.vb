@@ -37,6 +37,7 @@ Partial Public Class MainControl
         RedoStack.Push(_project.Clone())
         _project = UndoStack.Pop()
         RebuildVisualState(_project, Tables, Notes)
+        RebuildTablesList(LstTableList, _project)
         ResetInteractionState()
         InvalidateAllPanels(_skControl, _miniMapControl)
     End Sub
@@ -48,6 +49,7 @@ Partial Public Class MainControl
         UndoStack.Push(_project.Clone())
         _project = RedoStack.Pop()
         RebuildVisualState(_project, Tables, Notes)
+        RebuildTablesList(LstTableList, _project)
         ResetInteractionState()
         InvalidateAllPanels(_skControl, _miniMapControl)
     End Sub
@@ -302,6 +304,7 @@ Partial Public Class MainControl
         Next
 
         _project.IsDirty = True
+        RebuildTablesList(LstTableList, _project)
         InvalidateAllPanels(_skControl, _miniMapControl)
     End Sub
 
@@ -327,8 +330,9 @@ Partial Public Class MainControl
 
             Dim clone = original.Clone()
 
-            ' This maps each copied table's id to its clone's id, so relations can be retargeted
-            ' below. It relies on Clone giving the copy its own Id.
+            ' Clone keeps the Id, so the copy gets its own here; the map lets relations be
+            ' retargeted below.
+            clone.Id = Guid.NewGuid()
             idMap(original.Id) = clone.Id
 
             ' The offset is added to the clipboard positions, not to the last paste. Every paste
@@ -365,6 +369,7 @@ Partial Public Class MainControl
         Next
 
         _project.IsDirty = True
+        RebuildTablesList(LstTableList, _project)
 
         InvalidateAllPanels(_skControl, _miniMapControl)
     End Sub
@@ -401,6 +406,7 @@ Partial Public Class MainControl
 
             Dim clone = original.Table.Clone()
 
+            clone.Id = Guid.NewGuid()
             idMap(original.Table.Id) = clone.Id
 
             clone.PositionX += pasteOffsetX
@@ -439,6 +445,7 @@ Partial Public Class MainControl
         Next
 
         _project.IsDirty = True
+        RebuildTablesList(LstTableList, _project)
 
         InvalidateAllPanels(_skControl, _miniMapControl)
     End Sub

@@ -824,7 +824,7 @@ Public Module SubsAndFunctions
     ' ============================================================
     ' Focus Zone
     ' ============================================================
-    Public Sub FocusZone(zoneId As Guid, Tables As List(Of DbTableVisual), _skControl As SKControl, _miniMapControl As SKControl, Zoom As Single, ByRef Offset As SKPoint)
+    Public Sub FocusZone(zoneId As Guid, Tables As List(Of DbTableVisual), _skControl As SKControl, _miniMapControl As SKControl, ByRef Zoom As Single, ByRef Offset As SKPoint)
         Dim minX As Single = Single.MaxValue
         Dim minY As Single = Single.MaxValue
         Dim maxX As Single = Single.MinValue
@@ -2608,7 +2608,7 @@ Public Module SubsAndFunctions
     ' ============================================================
     ' FOCUS NOTE
     ' ============================================================
-    Public Sub FocusNote(note As DbNote, zoom As Single, ByRef offset As SKPoint, _skcontrol As SKControl)
+    Public Sub FocusNote(note As DbNote, ByRef zoom As Single, ByRef offset As SKPoint, _skcontrol As SKControl)
         ' centar napomene u world koordinatama
         Dim targetX As Single = note.X + note.Width / 2
         Dim targetY As Single = note.Y + note.Height / 2
@@ -2709,11 +2709,11 @@ Public Module SubsAndFunctions
 
             ' table name/comments
             If Not String.IsNullOrEmpty(t.Name) AndAlso t.Name.ToLower.Contains(query) Then match = True
-            If Not match AndAlso Not String.IsNullOrEmpty(t.Comments) AndAlso t.Comments.ToLower.Contains(query) Then match = True
+            If Not match AndAlso Not String.IsNullOrEmpty(t.Settings.Comment) AndAlso t.Settings.Comment.ToLower.Contains(query) Then match = True
 
             If match Then
                 Dim text As String = t.Name
-                If Not String.IsNullOrEmpty(t.Comments) Then text &= " (" & t.Comments & ")"
+                If Not String.IsNullOrEmpty(t.Settings.Comment) Then text &= " (" & t.Settings.Comment & ")"
 
                 Dim r As New ListViewItem("Table")
                 r.SubItems.Add(text)

@@ -180,7 +180,7 @@ Public Class DbProject
             sb.AppendLine("<b>Engine:</b> " & tbl.Settings.Engine & "<br>")
             sb.AppendLine("<b>Charset:</b> " & tbl.Settings.Charset & "<br>")
             sb.AppendLine("<b>Collation:</b> " & tbl.Settings.Collation & "<br>")
-            sb.AppendLine("<b>Comment:</b> " & tbl.Comments)
+            sb.AppendLine("<b>Comment:</b> " & tbl.Settings.Comment)
             sb.AppendLine("</p>")
 
             sb.AppendLine("<h3>Columns</h3>")

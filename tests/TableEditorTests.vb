@@ -1,0 +1,232 @@
+Imports System.Configuration
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports ListViewEx
+Imports MySql.Data.MySqlClient
+Imports QualeNia
+Imports QualeNia.Ixdato.DatabaseDesigner.Core
+
+''' <summary>The table editor (FrmAddEditTable), create table from SQL (FrmAddFrmSQL) and the DDL view
+''' (FrmDDLTableShow). No dialog is run modally: a form already shown makes ShowDialog throw at once.</summary>
+Public Class TableEditorTests
+
+    Private Shared Function Invoke(owner As Object, name As String, ParamArray args As Object()) As Object
+        Return owner.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(owner, args)
+    End Function
+
+    ''' <summary>The editor as ShowForm prepares it, without showing it.</summary>
+    Private Shared Function Editor(table As DbTable, name As String) As FrmAddEditTable
+        Dim frm As New FrmAddEditTable()
+        GetType(FrmAddEditTable).GetField("_workingTable", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, table)
+        Invoke(frm, "InitializeForm")
+        frm.TxtTableName.Text = name
+        Return frm
+    End Function
+
+    ''' <summary>Types text into a cell through the grid's own editor and accepts it (an edit still open,
+    ''' as Add leaves one, is dropped first).</summary>
+    Private Shared Sub EditCell(lv As ListViewEx.ListViewEx, editor As Control, row As Integer, cell As Integer, text As String)
+        lv.EndEditing(False)
+        lv.StartEditing(editor, lv.Items(row), cell)
+        editor.Text = text
+        lv.EndEditing(True)
+    End Sub
+
+    ''' <summary>Runs Save And Close and gives the message a failed rule shows, or Nothing. The message box
+    ''' is shown beforehand, so its ShowDialog throws after the message is set instead of blocking.</summary>
+    Private Shared Function SaveMessage(frm As FrmAddEditTable) As String
+        Dim box = QualeNia.My.MyProject.Forms.FrmMsgBox
+        box.Show()
+        Try
+            Invoke(frm, "ToolStripButton3_Click", Nothing, EventArgs.Empty)
+            Return Nothing
+        Catch ex As TargetInvocationException When TypeOf ex.InnerException Is InvalidOperationException
+            Return box.Label1.Text
+        Finally
+            box.Hide()
+        End Try
+    End Function
+
+    Private Shared Function RuleOf(table As DbTable, name As String) As String
+        Using frm = Editor(table, name)
+            Return SaveMessage(frm)
+        End Using
+    End Function
+
+    Private Shared Function Col(name As String, Optional pk As Boolean = False) As DbColumn
+        Return New DbColumn With {.Name = name, .DataType = "INT", .IsPrimaryKey = pk, .NotNull = pk}
+    End Function
+
+    <Fact>
+    Public Sub AddTable_ColumnsIndexesAndSettingsAreSaved()
+        Using frm = Editor(New DbTable(), "customers")
+            Dim t = ViewerTests.Field(Of DbTable)(frm, "_workingTable")
+            For i = 1 To 5
+                Invoke(frm, "TsbColumnsAdd_Click", Nothing, EventArgs.Empty)
+            Next
+            Dim lv = frm.LvColumns
+            EditCell(lv, frm.TxtColumnsCellEditor, 1, 1, "email")
+            EditCell(lv, frm.CbColumnCellEditor, 2, 2, "varchar")
+            Assert.Equal(150, t.Columns(2).Length)
+            EditCell(lv, frm.TxtColumnsCellEditor, 2, 3, "200")
+            EditCell(lv, frm.TxtColumnsCellEditor, 2, 8, "nobody")
+            EditCell(lv, frm.TxtColumnsCellEditor, 2, 9, "it's the name")
+            EditCell(lv, frm.TxtColumnsCellEditor, 2, 1, "full_name")
+            Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(2), 4))
+            lv.Items(4).Selected = True
+            Invoke(frm, "TsbColumsRemove_Click", Nothing, EventArgs.Empty)
+            lv.Items(3).Selected = True
+            Invoke(frm, "LvColumns_KeyUp", lv, New KeyEventArgs(Keys.Delete))
+            lv.Items(2).Selected = True
+            Invoke(frm, "TsbUp_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"id_customer", "full_name", "email"}, t.Columns.Select(Function(c) c.Name))
+            Invoke(frm, "TsbDown_Click", Nothing, EventArgs.Empty)
+            Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(1), 6))
+            Assert.Equal("email", t.Columns(0).Name)
+            Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(1), 6))
+
+            Invoke(frm, "TsbIndexAdd_Click", Nothing, EventArgs.Empty)
+            EditCell(frm.LvIndexes, frm.TxtIndexesCellEditor, 1, 1, "ix_email")
+            EditCell(frm.LvIndexes, frm.CbIndexTypeCellEditor, 1, 2, "UNIQUE")
+            EditCell(frm.LvIndexes, frm.CbIndexTypeCellEditor, 1, 2, "INDEX")
+            frm.LvIndexes.Items(1).Selected = True
+            lv.SelectedItems.Clear()
+            lv.Items(1).Selected = True
+            Invoke(frm, "LstIndexColumns_DragDrop", frm.LstIndexColumns,
+                   New DragEventArgs(New DataObject(lv.SelectedItems), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+            Invoke(frm, "TsbStandardInsertAdd_Click", Nothing, EventArgs.Empty)
+            EditCell(frm.LvStandardInsert, frm.TxtStandardInsertCellEditor, 0, 2, "Ann")
+
+            frm.CbTableType.Text = "MYISAM"
+            frm.CbCharSet.Text = "latin1"
+            frm.CbCollation.Text = "latin1_swedish_ci"
+            frm.TxtIncrement.Text = "100"
+            frm.TxtComments.Text = "Customer's data"
+            Assert.Null(SaveMessage(frm))
+            Assert.Equal(DialogResult.OK, frm.DialogResult)
+            Assert.Equal("Ann", t.StandardInsert.Single()("full_name"))
+            Assert.Equal(String.Join(Environment.NewLine,
+                "CREATE TABLE `customers` (",
+                "  `id_customer` INT NOT NULL AUTO_INCREMENT,",
+                "  `email` INT NULL,",
+                "  `full_name` varchar(200) NOT NULL DEFAULT 'nobody' COMMENT 'it''s the name',",
+                "  PRIMARY KEY (`id_customer`),",
+                "  KEY `ix_email` (`email`)",
+                ") ENGINE=MYISAM DEFAULT CHARSET=latin1 COLLATE=latin1_swedish_ci AUTO_INCREMENT=100 COMMENT='Customer''s data';",
+                ""), t.GenerateDDL())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveRules_StopTheSaveWithTheirMessage()
+        Dim noKey As New DbTable()
+        noKey.Columns.Add(Col("id"))
+        Assert.Equal("Table must contain a primary key.", RuleOf(noKey, "t"))
+        Dim twoNames As New DbTable()
+        twoNames.Columns.AddRange({Col("id", True), Col("ID")})
+        Assert.Equal("Duplicate column name: ID", RuleOf(twoNames, "t"))
+        Dim emptyIndex As New DbTable()
+        emptyIndex.Columns.Add(Col("id", True))
+        emptyIndex.Indexes.Add(New DbIndex With {.Name = "ix", .IndexType = IndexType.Index})
+        Assert.Equal("Index 'ix' must contain at least one column.", RuleOf(emptyIndex, "t"))
+        Assert.Equal("Table name cannot start with a number.", RuleOf(twoNames, "1t"))
+        Assert.Equal("Table name is required.", RuleOf(New DbTable(), ""))
+    End Sub
+
+    <Fact>
+    Public Sub CreateFromSql_ParsesTheStatementAndItsDdlRunsOnTheServer()
+        Dim dlg As New FrmAddFrmSQL()
+        dlg.MySQL_DDL.Text = (
+            "CREATE TABLE IF NOT EXISTS `orders` (" & vbCrLf &
+            "  `id` int(11) NOT NULL AUTO_INCREMENT," & vbCrLf &
+            "  `code` varchar(40) NOT NULL DEFAULT 'none'," & vbCrLf &
+            "  `total` decimal(10,2) DEFAULT 0," & vbCrLf &
+            "  PRIMARY KEY (`id`)," & vbCrLf &
+            "  UNIQUE KEY `uk_code` (`code`)," & vbCrLf &
+            "  KEY `ix_total` (`total`, `code`)," & vbCrLf &
+            "  CONSTRAINT `fk_x` FOREIGN KEY (`id`) REFERENCES `other` (`id`)" & vbCrLf &
+            ") ENGINE=InnoDB DEFAULT CHARSET=utf8mb4 COLLATE=utf8mb4_unicode_ci;")
+        Invoke(dlg, "Button1_Click", Nothing, EventArgs.Empty)
+        Dim t = ViewerTests.Field(Of DbTable)(dlg, "_answer")
+        Assert.Equal("orders", t.Name)
+        Assert.Equal({"id", "code", "total"}, t.Columns.Select(Function(c) c.Name))
+        Assert.Equal({"INT", "VARCHAR", "DECIMAL"}, t.Columns.Select(Function(c) c.DataType))
+        Assert.Equal({11, 40, 0}, t.Columns.Select(Function(c) c.Length))
+        Assert.True(t.Columns(0).IsPrimaryKey AndAlso t.Columns(0).AutoIncrement AndAlso t.Columns(1).NotNull)
+        Assert.Equal("'none'", t.Columns(1).DefaultValue)
+        Assert.Equal({"uk_code:Unique:code", "ix_total:Index:total,code"},
+                     t.Indexes.Select(Function(i) $"{i.Name}:{i.IndexType}:{String.Join(",", i.Columns)}"))
+        Assert.Equal({"InnoDB", "utf8mb4", "utf8mb4_unicode_ci"}, {t.Settings.Engine, t.Settings.Charset, t.Settings.Collation})
+        Assert.Equal("users", dlg.ParseCreateTable("create table if not exists users (id int)").Name)
+        ' The toolbar reuses one instance: a later use must not hand back an earlier answer.
+        Using again As New FrmAddFrmSQL()
+            GetType(FrmAddFrmSQL).GetField("_answer", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(again, t)
+            again.Show()
+            Assert.Throws(Of InvalidOperationException)(Sub() again.ShowMe())
+            Assert.Null(ViewerTests.Field(Of DbTable)(again, "_answer"))
+        End Using
+
+        Dim s = ConfigurationManager.AppSettings
+        Using conn As New MySqlConnection($"Server={s("DbHost")};Port={s("DbPort")};Uid={s("DbUser")};Pwd={s("DbPassword")};")
+            conn.Open()
+            Using cmd As New MySqlCommand("DROP DATABASE IF EXISTS qn_test_tableeditor; CREATE DATABASE qn_test_tableeditor; USE qn_test_tableeditor; " &
+                                          t.GenerateDDL() & " SHOW CREATE TABLE orders", conn)
+                Using r = cmd.ExecuteReader()
+                    Assert.True(r.Read())
+                    Assert.Contains("`code` varchar(40) NOT NULL DEFAULT 'none'", r.GetString(1))
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GenerateDdl_KeysOptionsAndForeignKeysFromConstraints()
+        Dim t As New DbTable With {.Name = "orders"}
+        t.Columns.AddRange({Col("id", True), Col("customer_id")})
+        t.Indexes.Add(New DbIndex With {.Name = "PK_orders", .IndexType = IndexType.Primary, .Columns = New List(Of String) From {"id"}})
+        t.Indexes.Add(New DbIndex With {.Name = "ux_c", .IndexType = IndexType.Unique, .Columns = New List(Of String) From {"customer_id", "id"}})
+        t.Indexes.Add(New DbIndex With {.Name = "ft", .IndexType = IndexType.FullText, .Columns = New List(Of String) From {"customer_id"}})
+        t.Settings = New DbTableSettings With {.Engine = "InnoDB", .Charset = "utf8mb4", .Collation = "", .AutoIncrement = 1}
+        t.Constraints.Add(New DbConstraint With {.Name = "fk_cust", .Type = ConstraintType.ForeignKey, .ReferenceTable = "customers",
+                          .Columns = New List(Of String) From {"customer_id"}, .ReferenceColumns = New List(Of String) From {"id"}})
+        t.Constraints.Add(New DbConstraint With {.Name = "uq", .Type = ConstraintType.Unique, .Columns = New List(Of String) From {"id"}})
+        Dim ddl = String.Join(Environment.NewLine,
+            "CREATE TABLE `orders` (",
+            "  `id` INT NOT NULL,",
+            "  `customer_id` INT NULL,",
+            "  PRIMARY KEY (`id`),",
+            "  UNIQUE KEY `ux_c` (`customer_id`, `id`),",
+            "  FULLTEXT KEY `ft` (`customer_id`)",
+            ") ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;", "")
+        Assert.Equal(ddl, t.GenerateDDL())
+        Dim fk = Assert.Single(t.GenerateForeignKeyDDL())
+        Assert.Equal("ALTER TABLE `orders` ADD CONSTRAINT `fk_cust` FOREIGN KEY (`customer_id`) REFERENCES `customers` (`id`);",
+                     String.Join(" ", fk.Split({vbCr, vbLf, " "}, StringSplitOptions.RemoveEmptyEntries)))
+
+        ' Show DDL for one table: the Include FK's toggle appears and adds or drops the ALTER statements.
+        Using frm As New FrmDDLTableShow()
+            frm.Show()
+            Assert.Throws(Of InvalidOperationException)(Sub() frm.ShowMe(t))
+            Assert.True(frm.CheckBox1.Visible)
+            Assert.Equal(ddl, frm.MySQL_DDL.Text)
+            frm.CheckBox1.Checked = True
+            Assert.Equal(ddl & Environment.NewLine & fk, frm.MySQL_DDL.Text)
+            frm.CheckBox1.Checked = False
+            Assert.Equal(ddl, frm.MySQL_DDL.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CharsetFiles_ListTheCollationsOfEachOfferedCharset()
+        Dim dir = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "charsets")
+        Using frm As New FrmAddEditTable()
+            For Each charset As String In frm.CbCharSet.Items
+                Dim file = Path.Combine(dir, charset & ".chr")
+                ' The server here knows neither utf8 (only as utf8mb3) nor gb18030.
+                Assert.Equal(charset <> "utf8" AndAlso charset <> "gb18030", IO.File.Exists(file))
+                If IO.File.Exists(file) Then Assert.All(IO.File.ReadAllLines(file), Sub(l) Assert.StartsWith(charset, l))
+            Next
+        End Using
+    End Sub
+
+End Class
