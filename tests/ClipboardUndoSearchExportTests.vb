@@ -21,6 +21,7 @@ Public Class ClipboardUndoSearchExportTests
         Dim ctl As New MainControl With {.Size = New Drawing.Size(1400, 900)}
         ctl._project.Tables.AddRange({customer, orders, New DbTable With {.Name = "product", .PositionX = 100, .PositionY = 400}})
         ctl._project.Relations.Add(New DbRelation With {.FromTableId = customer.Id, .ToTableId = orders.Id, .ToColumnIndex = 0})
+        ctl._project.Notes.Add(New DbNote With {.Text = "restock monthly"})
         SubsAndFunctions.RebuildVisualState(ctl._project, ctl.Tables, ctl.Notes)
         UndoStack.Clear()
         RedoStack.Clear()
@@ -37,67 +38,74 @@ Public Class ClipboardUndoSearchExportTests
 
     <Fact>
     Public Sub PasteAndDuplicate_GiveNewIdsAndRelateTheCopies()
-        Dim ctl = ControlWithShop()
-        Dim tables = ctl._project.Tables
-        ctl.Tables(0).IsSelected = True
-        ctl.Tables(1).IsSelected = True
-        ctl._project.Relations(0).IsSelected = True
-        Click(ctl, "TsbCopy_Click")
-        Click(ctl, "TsbPaste_Click")
+        Using ctl = ControlWithShop()
+            Dim tables = ctl._project.Tables
+            ctl.Tables(0).IsSelected = True
+            ctl.Tables(1).IsSelected = True
+            ctl._project.Relations(0).IsSelected = True
+            Click(ctl, "TsbCopy_Click")
+            Click(ctl, "TsbPaste_Click")
 
-        Assert.Equal(5, tables.Select(Function(t) t.Id).Distinct().Count())
-        Assert.Equal({140.0F, 140.0F}, {tables(3).PositionX, tables(3).PositionY})
-        Dim pasted = ctl._project.Relations(1)
-        Assert.Equal({tables(3).Id, tables(4).Id}, {pasted.FromTableId, pasted.ToTableId})
-        Assert.Equal(5, Listed(ctl))
+            Assert.Equal(5, tables.Select(Function(t) t.Id).Distinct().Count())
+            Assert.Equal({140.0F, 140.0F}, {tables(3).PositionX, tables(3).PositionY})
+            Dim pasted = ctl._project.Relations(1)
+            Assert.Equal({tables(3).Id, tables(4).Id}, {pasted.FromTableId, pasted.ToTableId})
+            Assert.Equal(5, Listed(ctl))
 
-        ' The pasted copies stay selected: duplicating them relates the duplicates to each other.
-        Click(ctl, "TsbDuplicate_Click")
-        Assert.Equal(7, tables.Select(Function(t) t.Id).Distinct().Count())
-        Dim duplicated = ctl._project.Relations(2)
-        Assert.Equal({tables(5).Id, tables(6).Id}, {duplicated.FromTableId, duplicated.ToTableId})
-        Assert.Equal(1, ctl._project.Relations.Where(Function(r) r.FromTableId = tables(0).Id OrElse r.ToTableId = tables(1).Id).Count())
-        Assert.Equal(7, Listed(ctl))
+            ' The pasted copies stay selected: duplicating them relates the duplicates to each other.
+            Click(ctl, "TsbDuplicate_Click")
+            Assert.Equal(7, tables.Select(Function(t) t.Id).Distinct().Count())
+            Dim duplicated = ctl._project.Relations(2)
+            Assert.Equal({tables(5).Id, tables(6).Id}, {duplicated.FromTableId, duplicated.ToTableId})
+            Assert.Equal(1, ctl._project.Relations.Where(Function(r) r.FromTableId = tables(0).Id OrElse r.ToTableId = tables(1).Id).Count())
+            Assert.Equal(7, Listed(ctl))
+        End Using
     End Sub
 
     <Fact>
     Public Sub CtrlZ_RestoresTheModelBeforeACut_CtrlY_TheOneAfter()
-        Dim ctl = ControlWithShop()
-        ctl.Tables(1).IsSelected = True
-        Click(ctl, "TsbCut_Click")
-        Assert.Equal({"customer", "product"}, ctl._project.Tables.Select(Function(t) t.Name))
-        Assert.Empty(ctl._project.Relations)
+        Using ctl = ControlWithShop()
+            ctl.Tables(1).IsSelected = True
+            Click(ctl, "TsbCut_Click")
+            Assert.Equal({"customer", "product"}, ctl._project.Tables.Select(Function(t) t.Name))
+            Assert.Empty(ctl._project.Relations)
 
-        Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Z))
-        Assert.Equal({"customer", "orders", "product"}, ctl._project.Tables.Select(Function(t) t.Name))
-        Assert.Single(ctl._project.Relations)
-        Assert.Same(ctl._project.Tables(1), ctl.Tables.Single(Function(v) v.Table.Name = "orders").Table)
-        Assert.Equal(3, Listed(ctl))
+            Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Z))
+            Assert.Equal({"customer", "orders", "product"}, ctl._project.Tables.Select(Function(t) t.Name))
+            Assert.Single(ctl._project.Relations)
+            Assert.Equal("restock monthly", Assert.Single(ctl._project.Notes).Text)
+            Assert.Same(ctl._project.Tables(1), ctl.Tables.Single(Function(v) v.Table.Name = "orders").Table)
+            Assert.Equal(3, Listed(ctl))
 
-        Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Y))
-        Assert.Equal({"customer", "product"}, ctl._project.Tables.Select(Function(t) t.Name))
-        Assert.Equal(2, Listed(ctl))
+            Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Y))
+            Assert.Equal({"customer", "product"}, ctl._project.Tables.Select(Function(t) t.Name))
+            Assert.Equal(2, Listed(ctl))
+        End Using
     End Sub
 
     <Fact>
     Public Sub SearchOnEnter_FindsATableByItsComment_AndChoosingItCentresIt()
-        Dim ctl = ControlWithShop()
-        ctl.CreateControl()
-        ViewerTests.Field(Of ToolStripTextBox)(ctl, "_TxtSearch").Text = "BUYERS"
-        GetType(MainControl).GetMethod("TxtSearch_KeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {Nothing, New KeyEventArgs(Keys.Return)})
+        Using ctl = ControlWithShop()
+            ctl.CreateControl()
+            ViewerTests.Field(Of ToolStripTextBox)(ctl, "_TxtSearch").Text = "BUYERS"
+            GetType(MainControl).GetMethod("TxtSearch_KeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {Nothing, New KeyEventArgs(Keys.Return)})
 
-        Dim hit = ViewerTests.Field(Of ListView)(ctl, "_LstSearch").Items.Cast(Of ListViewItem).Single()
-        Assert.Equal("Table", hit.Text)
-        Assert.Equal("customer (buyers of the shop)", hit.SubItems(1).Text)
-        Dim canvas = ViewerTests.Field(Of Control)(ctl, "_skControl")
-        Dim t = ctl._project.Tables(0)
-        Assert.Equal(canvas.Width / 2.0F, ctl.Offset.X + (t.PositionX + t.VisualWidth / 2.0F) * ctl.Zoom, 1)
-        Assert.Equal(canvas.Height / 2.0F, ctl.Offset.Y + (t.PositionY + t.VisualHeight / 2.0F) * ctl.Zoom, 1)
+            Dim hit = ViewerTests.Field(Of ListView)(ctl, "_LstSearch").Items.Cast(Of ListViewItem).Single()
+            Assert.Equal("Table", hit.Text)
+            Assert.Equal("customer (buyers of the shop)", hit.SubItems(1).Text)
+            Dim canvas = ViewerTests.Field(Of Control)(ctl, "_skControl")
+            Dim t = ctl._project.Tables(0)
+            Assert.Equal(canvas.Width / 2.0F, ctl.Offset.X + (t.PositionX + t.VisualWidth / 2.0F) * ctl.Zoom, 1)
+            Assert.Equal(canvas.Height / 2.0F, ctl.Offset.Y + (t.PositionY + t.VisualHeight / 2.0F) * ctl.Zoom, 1)
+        End Using
     End Sub
 
     <Fact>
     Public Sub HtmlReport_HoldsEachTablesOptionsCommentColumnsAndIndexes()
-        Dim html = ControlWithShop()._project.GenerateHtmlReport()
+        Dim html As String
+        Using ctl = ControlWithShop()
+            html = ctl._project.GenerateHtmlReport()
+        End Using
         Dim nl = Environment.NewLine
         Assert.Contains("<b>Engine:</b> InnoDB", html)
         Assert.Contains("<b>Comment:</b> buyers of the shop", html)
@@ -108,26 +116,27 @@ Public Class ClipboardUndoSearchExportTests
     <Fact>
     Public Sub ImageExport_WritesADecodablePngOfTheModelsSize()
         ' The steps ExportImageToolStripMenuItem_Click takes once its file dialog has answered.
-        Dim ctl = ControlWithShop()
-        Dim bounds = SubsAndFunctions.GetModelBounds(ctl.Tables, ctl._project)
-        Assert.Equal(New SKRect(100, 100, 500 + ctl.Tables(1).Table.VisualWidth, 400 + ctl.Tables(2).Table.VisualHeight), bounds)
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
-        Using bitmap As New SKBitmap(CInt(bounds.Width + 120), CInt(bounds.Height + 120), False)
-            Using canvas As New SKCanvas(bitmap)
-                canvas.Clear(New SKColor(30, 30, 30))
-                canvas.Translate(-bounds.Left + 60, -bounds.Top + 60)
-                SubsAndFunctions.RenderFullModel(canvas, ctl._project, ctl.Tables)
+        Using ctl = ControlWithShop()
+            Dim bounds = SubsAndFunctions.GetModelBounds(ctl.Tables, ctl._project)
+            Assert.Equal(New SKRect(100, 100, 500 + ctl.Tables(1).Table.VisualWidth, 400 + ctl.Tables(2).Table.VisualHeight), bounds)
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
+            Using bitmap As New SKBitmap(CInt(bounds.Width + 120), CInt(bounds.Height + 120), False)
+                Using canvas As New SKCanvas(bitmap)
+                    canvas.Clear(New SKColor(30, 30, 30))
+                    canvas.Translate(-bounds.Left + 60, -bounds.Top + 60)
+                    SubsAndFunctions.RenderFullModel(canvas, ctl._project, ctl.Tables)
+                End Using
+                Using img = SKImage.FromBitmap(bitmap), data = img.Encode(SKEncodedImageFormat.Png, 100), stream = IO.File.Create(file)
+                    data.SaveTo(stream)
+                End Using
             End Using
-            Using img = SKImage.FromBitmap(bitmap), data = img.Encode(SKEncodedImageFormat.Png, 100), stream = IO.File.Create(file)
-                data.SaveTo(stream)
-            End Using
-        End Using
 
-        Using png = SKBitmap.Decode(file)
-            Assert.Equal(CInt(bounds.Width + 120), png.Width)
-            Assert.Equal(CInt(bounds.Height + 120), png.Height)
-            ' The first table's header is drawn where the 60-unit padding puts it.
-            Assert.NotEqual(New SKColor(30, 30, 30), png.GetPixel(60 + CInt(ctl.Tables(0).Table.VisualWidth / 2), 70))
+            Using png = SKBitmap.Decode(file)
+                Assert.Equal(CInt(bounds.Width + 120), png.Width)
+                Assert.Equal(CInt(bounds.Height + 120), png.Height)
+                ' The first table's header is drawn where the 60-unit padding puts it.
+                Assert.NotEqual(New SKColor(30, 30, 30), png.GetPixel(60 + CInt(ctl.Tables(0).Table.VisualWidth / 2), 70))
+            End Using
         End Using
     End Sub
 

@@ -27,49 +27,52 @@ Public Class DesignerFileTests
 
     <Fact>
     Public Sub NewControl_StartsWithAnEmptyCleanProject()
-        Dim ctl As New MainControl()
-        Assert.NotNull(ctl._project)
-        Assert.Empty(ctl._project.Tables)
-        Assert.Empty(ctl._project.ZoneAreas)
-        Assert.False(ctl._project.IsDirty)
-        Assert.Equal("", ctl._project.FilePath)
+        Using ctl As New MainControl()
+            Assert.NotNull(ctl._project)
+            Assert.Empty(ctl._project.Tables)
+            Assert.Empty(ctl._project.ZoneAreas)
+            Assert.False(ctl._project.IsDirty)
+            Assert.Equal("", ctl._project.FilePath)
+        End Using
     End Sub
 
     <Fact>
     Public Sub OpenProject_BringsInEveryPart()
         Dim file = TempFile()
         DbProjectIO.SaveProject(ModelWithEveryPart(), file)
-        Dim ctl As New MainControl()
-        ctl.OpenProject(file)
+        Using ctl As New MainControl()
+            ctl.OpenProject(file)
 
-        Assert.Equal(file, ctl._project.FilePath)
-        Assert.Equal("invoice", Assert.Single(ViewerTests.Field(Of List(Of DbTableVisual))(ctl, "Tables")).Table.Name)
-        Assert.Single(ViewerTests.Field(Of List(Of DbNote))(ctl, "Notes"))
-        Assert.Equal(1, ctl.LstTableList.Items.Count)
-        Assert.Equal(1, ctl.LstZoneList.Items.Count)
-        Assert.Equal("Core", Assert.Single(ctl._project.ZoneAreas).Title)
-        Assert.Equal("Checkout", Assert.Single(ctl._project.FlowContainers).Name)
+            Assert.Equal(file, ctl._project.FilePath)
+            Assert.Equal("invoice", Assert.Single(ViewerTests.Field(Of List(Of DbTableVisual))(ctl, "Tables")).Table.Name)
+            Assert.Single(ViewerTests.Field(Of List(Of DbNote))(ctl, "Notes"))
+            Assert.Equal(1, ctl.LstTableList.Items.Count)
+            Assert.Equal(1, ctl.LstZoneList.Items.Count)
+            Assert.Equal("Core", Assert.Single(ctl._project.ZoneAreas).Title)
+            Assert.Equal("Checkout", Assert.Single(ctl._project.FlowContainers).Name)
+        End Using
     End Sub
 
     <Fact>
     Public Sub SaveProject_WritesFileClearsDirtyAndReopensTheSame()
         Dim file = TempFile()
-        Dim ctl As New MainControl()
-        ctl._project = ModelWithEveryPart()
-        ctl._project.FilePath = file
-        ctl._project.IsDirty = True
+        Using ctl As New MainControl()
+            ctl._project = ModelWithEveryPart()
+            ctl._project.FilePath = file
+            ctl._project.IsDirty = True
 
-        Assert.True(ctl.SaveProject())
-        Assert.False(ctl._project.IsDirty)
-        Dim reopened = DbProjectIO.OpenProject(file)
-        Dim area = Assert.Single(reopened.ZoneAreas)
-        Assert.Equal(New SKPoint(10, 20), area.Position)
-        Assert.Equal(New SKRect(0, 0, 400, 300), area.BaseRect)
-        Assert.Equal(New SKRect(40, 40, 120, 100), Assert.Single(area.SubtractRects))
-        Assert.Equal(reopened.Zones(0).Id, reopened.Tables(0).ZoneId)
-        Assert.Equal(SKColors.Teal, reopened.Zones(0).Color)
-        Assert.Equal("paid monthly", reopened.Notes(0).Text)
-        Assert.Equal("Checkout", reopened.FlowContainers(0).Name)
+            Assert.True(ctl.SaveProject())
+            Assert.False(ctl._project.IsDirty)
+            Dim reopened = DbProjectIO.OpenProject(file)
+            Dim area = Assert.Single(reopened.ZoneAreas)
+            Assert.Equal(New SKPoint(10, 20), area.Position)
+            Assert.Equal(New SKRect(0, 0, 400, 300), area.BaseRect)
+            Assert.Equal(New SKRect(40, 40, 120, 100), Assert.Single(area.SubtractRects))
+            Assert.Equal(reopened.Zones(0).Id, reopened.Tables(0).ZoneId)
+            Assert.Equal(SKColors.Teal, reopened.Zones(0).Color)
+            Assert.Equal("paid monthly", reopened.Notes(0).Text)
+            Assert.Equal("Checkout", reopened.FlowContainers(0).Name)
+        End Using
     End Sub
 
 End Class

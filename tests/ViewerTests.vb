@@ -29,18 +29,19 @@ Public Class ViewerTests
 
     <Fact>
     Public Sub OpenProject_LaysOutTablesAndResolvesRelation()
-        Dim ctl As New MainControl()
-        ctl.OpenProject(SavedProject())
+        Using ctl As New MainControl()
+            ctl.OpenProject(SavedProject())
 
-        Assert.Equal("shop", ctl._project.Name)
-        Dim tables = Field(Of List(Of DbTableVisual))(ctl, "Tables")
-        Assert.Equal({"customer", "order"}, tables.Select(Function(t) t.Table.Name))
-        Assert.All(tables, Sub(t) Assert.True(t.Table.VisualWidth > 0 AndAlso t.Table.VisualHeight > 0))
-        Assert.Single(Field(Of List(Of DbNote))(ctl, "Notes"))
-        Assert.Equal(ctl._project.Zones(0).Id, ctl._project.Tables(0).ZoneId)
-        Dim path = BuildRelationPath(ctl._project.Relations(0), tables)
-        Assert.NotNull(path)
-        Assert.Equal(tables(0).GetColumnAnchorPoint(0, False), path.Points.First())
+            Assert.Equal("shop", ctl._project.Name)
+            Dim tables = Field(Of List(Of DbTableVisual))(ctl, "Tables")
+            Assert.Equal({"customer", "order"}, tables.Select(Function(t) t.Table.Name))
+            Assert.All(tables, Sub(t) Assert.True(t.Table.VisualWidth > 0 AndAlso t.Table.VisualHeight > 0))
+            Assert.Single(Field(Of List(Of DbNote))(ctl, "Notes"))
+            Assert.Equal(ctl._project.Zones(0).Id, ctl._project.Tables(0).ZoneId)
+            Dim path = BuildRelationPath(ctl._project.Relations(0), tables)
+            Assert.NotNull(path)
+            Assert.Equal(tables(0).GetColumnAnchorPoint(0, False), path.Points.First())
+        End Using
     End Sub
 
     <Fact>

@@ -13,4 +13,11 @@ Public Class DbNote
     Public Property ZoneId As Guid? = Nothing
     Public Property ZoneScrollIndex As Integer = 0
     Public Property IsSelected As Boolean = False
+
+    ''' <summary>
+    ''' Every property is a value or a string, so a member-wise copy is a full one (Id included).
+    ''' </summary>
+    Public Function Clone() As DbNote
+        Return DirectCast(MemberwiseClone(), DbNote)
+    End Function
 End Class

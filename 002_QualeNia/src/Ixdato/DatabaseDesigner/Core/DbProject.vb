@@ -82,7 +82,8 @@ Public Class DbProject
 
     ''' <summary>
     ''' Scalar settings, including IsDirty and FilePath, are copied as values. Each table, zone,
-    ''' relation, flow container and zone area goes through its own Clone into the copy's own lists.
+    ''' relation, note, flow container and zone area goes through its own Clone into the copy's own
+    ''' lists.
     ''' </summary>
     Public Function Clone() As DbProject
         Dim clonedProject As New DbProject With {
@@ -114,6 +115,10 @@ Public Class DbProject
 
         For Each originalRelation In Me.Relations
             clonedProject.Relations.Add(originalRelation.Clone())
+        Next
+
+        For Each originalNote In Me.Notes
+            clonedProject.Notes.Add(originalNote.Clone())
         Next
 
         For Each originalFlowContainer In Me.FlowContainers
