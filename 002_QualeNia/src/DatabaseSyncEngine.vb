@@ -73,7 +73,7 @@ Public Class DatabaseSyncEngine
                 da.Fill(dt)
             End Using
             For Each row As DataRow In dt.Rows
-                result(Str(row("COLUMN_NAME"))) = row
+                result(DatabaseReverseEngineer.AsText(row("COLUMN_NAME"))) = row
             Next
         End Using
 
@@ -89,7 +89,7 @@ Public Class DatabaseSyncEngine
     Private Function ColumnMatches(col As DbColumn, row As DataRow) As Boolean
         Dim modelType = Text.RegularExpressions.Regex.Replace(If(col.DataType, "").Trim().ToLowerInvariant(), "\s+", " ") &
                         If(col.Length > 0, $"({col.Length})", "")
-        Dim columnType = Str(row("COLUMN_TYPE")).ToLowerInvariant()
+        Dim columnType = DatabaseReverseEngineer.AsText(row("COLUMN_TYPE")).ToLowerInvariant()
 
         ' Base type against DATA_TYPE, with the aliases the server rewrites.
         Dim baseType = modelType.Split("("c, " "c)(0)
@@ -100,7 +100,7 @@ Public Class DatabaseSyncEngine
             Case "real" : baseType = "double"
             Case "json" : baseType = "longtext"
         End Select
-        If baseType <> Str(row("DATA_TYPE")).ToLowerInvariant() Then Return False
+        If baseType <> DatabaseReverseEngineer.AsText(row("DATA_TYPE")).ToLowerInvariant() Then Return False
         If modelType.Contains("unsigned") <> columnType.Contains("unsigned") Then Return False
 
         ' Lengths: only those the model writes, and only when the server keeps any.
@@ -112,16 +112,16 @@ Public Class DatabaseSyncEngine
             Next
         End If
 
-        Dim dbNullable = Str(row("IS_NULLABLE")) = "YES"
-        Dim modelNullable = Not col.NotNull AndAlso Str(row("COLUMN_KEY")) <> "PRI"
+        Dim dbNullable = DatabaseReverseEngineer.AsText(row("IS_NULLABLE")) = "YES"
+        Dim modelNullable = Not col.NotNull AndAlso DatabaseReverseEngineer.AsText(row("COLUMN_KEY")) <> "PRI"
         If dbNullable <> modelNullable Then Return False
 
-        If col.AutoIncrement <> Str(row("EXTRA")).ToLowerInvariant().Contains("auto_increment") Then Return False
+        If col.AutoIncrement <> DatabaseReverseEngineer.AsText(row("EXTRA")).ToLowerInvariant().Contains("auto_increment") Then Return False
 
-        If NormalizeDefault(col.DefaultValue) <> NormalizeDefault(Str(row("COLUMN_DEFAULT"))) Then Return False
+        If NormalizeDefault(col.DefaultValue) <> NormalizeDefault(DatabaseReverseEngineer.AsText(row("COLUMN_DEFAULT"))) Then Return False
 
         Dim modelComment = If(String.IsNullOrWhiteSpace(col.Comments), "", col.Comments)
-        Return modelComment = Str(row("COLUMN_COMMENT"))
+        Return modelComment = DatabaseReverseEngineer.AsText(row("COLUMN_COMMENT"))
     End Function
 
     ''' <summary>
@@ -176,13 +176,5 @@ Public Class DatabaseSyncEngine
             .AlertMode = alertMode
         })
     End Sub
-
-    ''' <summary>
-    ''' information_schema text can come back as bytes from some servers; DBNull gives "".
-    ''' </summary>
-    Private Shared Function Str(value As Object) As String
-        If TypeOf value Is Byte() Then Return Text.Encoding.UTF8.GetString(DirectCast(value, Byte()))
-        Return Convert.ToString(value)
-    End Function
 
 End Class
