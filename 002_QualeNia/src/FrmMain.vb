@@ -111,9 +111,8 @@ Public Class FrmMain
             End If
         Next
 
-        ' No dirty projects — close immediately.
+        ' No dirty projects — the closing main form ends the program.
         If dirtyControls.Count = 0 Then
-            Application.Exit()
             Return
         End If
 
@@ -152,6 +151,8 @@ Public Class FrmMain
                     ' own Yes/No/Cancel prompt.
                     Me.Nav.PerformCloseAction(page)
                 Next
+                ' A tab kept by Cancel (or by a failed save) keeps the program open.
+                If Me.Nav.Pages.Count > 1 Then e.Cancel = True
 
             Case FrmCloseProgram.EResponseMode.rmSaveOneOrAll
                 ' Save every dirty project; cancel the exit if one save fails.

@@ -49,8 +49,9 @@ Partial Public Class MainControl
     Public Function HandleShortcut(keyData As Keys) As Boolean
         ' While flow node text is being edited, return False so the text editor keeps shortcuts
         ' such as Ctrl+C and Delete, instead of the canvas acting on them. The note editor likewise
-        ' keeps its keys (its own handler ends on Ctrl+Enter and cancels on Escape).
-        If _isPropertyFlowNodeTextEditing OrElse _editingNote IsNot Nothing Then Return False
+        ' keeps its keys (its own handler ends on Ctrl+Enter and cancels on Escape), and so does
+        ' the search box.
+        If _isPropertyFlowNodeTextEditing OrElse _editingNote IsNot Nothing OrElse TxtSearch.Focused Then Return False
 
         If (keyData And Keys.Control) = Keys.Control Then
             ' Only Control is masked off, so other modifiers stay in the value. Ctrl+Shift+Z
@@ -123,22 +124,18 @@ Partial Public Class MainControl
         ' Empty or whitespace paths are ignored without a message.
         If String.IsNullOrWhiteSpace(filePath) Then Return
 
-        Try
-            _project = DbProjectIO.OpenProject(filePath)
-            SubsAndFunctions.RebuildVisualState(_project, Tables, Notes)
+        _project = DbProjectIO.OpenProject(filePath)
+        SubsAndFunctions.RebuildVisualState(_project, Tables, Notes)
 
-            ' Layouts are recalculated only after the rebuild, because this loop walks the rebuilt
-            ' Tables list.
-            For Each table As DbTableVisual In Tables
-                table.RecalculateLayout()
-            Next
-            SubsAndFunctions.RebuildZonesList(LstZoneList, _project)
-            SubsAndFunctions.RebuildTablesList(LstTableList, _project)
-            SubsAndFunctions.InvalidateAllPanels(_skControl, _miniMapControl)
-            UpdateTabTitle(_project, Me)
-        Catch ex As Exception
-            FrmMsgBox.ShowMessage(Me, ex.Message, FrmMsgBox.msgButtonMode.msgOkOnly, FrmMsgBox.msgAlertMode.msgDanger)
-        End Try
+        ' Layouts are recalculated only after the rebuild, because this loop walks the rebuilt
+        ' Tables list.
+        For Each table As DbTableVisual In Tables
+            table.RecalculateLayout()
+        Next
+        SubsAndFunctions.RebuildZonesList(LstZoneList, _project)
+        SubsAndFunctions.RebuildTablesList(LstTableList, _project)
+        SubsAndFunctions.InvalidateAllPanels(_skControl, _miniMapControl)
+        UpdateTabTitle(_project, Me)
     End Sub
 
     Public Function SaveProject() As Boolean

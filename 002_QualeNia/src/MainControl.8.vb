@@ -68,7 +68,7 @@ Partial Public Class MainControl
     Private Sub TsbReverseEngeneering_Click(sender As Object, e As EventArgs) Handles TsbReverseEngeneering.Click
         Dim connectionResult = _project.TestConnection()
         ' Holding Shift merges the loaded tables into the current model. Without Shift, the
-        ' model's tables are cleared first.
+        ' model's tables and relations are cleared first.
         Dim keepExisting As Boolean = My.Computer.Keyboard.ShiftKeyDown
 
         If Not connectionResult.Item1 Then
@@ -83,7 +83,10 @@ Partial Public Class MainControl
                     Return
                 End If
 
-                If Not keepExisting Then _project.Tables.Clear()
+                If Not keepExisting Then
+                    _project.Tables.Clear()
+                    _project.Relations.Clear()
+                End If
 
                 For Each t In loadedTables
                     _project.Tables.Add(t)
@@ -629,7 +632,11 @@ Partial Public Class MainControl
 
                 ' The viewer is built from the saved project file, using the StandAlone and 7zip
                 ' folders under the application's startup folder.
-                StandaloneViewerExporter.CreateStandaloneViewer(_project.FilePath, Application.StartupPath & "\StandAlone", Application.StartupPath & "\7zip", .FileName, "TalbeFen.exe")
+                Try
+                    StandaloneViewerExporter.CreateStandaloneViewer(_project.FilePath, Application.StartupPath & "\StandAlone", Application.StartupPath & "\7zip", .FileName, "TalbeFen.exe")
+                Catch ex As Exception
+                    My.Forms.FrmMsgBox.ShowMessage(Me, "Export error: " & ex.Message, FrmMsgBox.msgButtonMode.msgOkOnly, FrmMsgBox.msgAlertMode.msgDanger)
+                End Try
             End With
         End Using
     End Sub

@@ -2669,9 +2669,13 @@ Public Module SubsAndFunctions
 
         ' ponavljamo dok se ništa ne promeni
         Dim changed = True
+        ' Without a cycle no level needs more passes than there are tables; a cycle of relations
+        ' (A→B→A) would raise its levels for ever, so the passes stop there.
+        Dim passes = 0
         ' One pass is not enough when relations are listed out of order: with B→C listed before
         ' A→B, C only reaches 2 on the second pass.
-        While changed
+        While changed AndAlso passes < _project.Tables.Count
+            passes += 1
             changed = False
             For Each rel In _project.Relations
                 Dim fromId = rel.FromTableId
