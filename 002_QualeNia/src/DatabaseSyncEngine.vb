@@ -4,8 +4,8 @@ Imports MySql.Data.MySqlClient
 ''' <summary>
 ''' Brings the database up to the model, one table at a time. A missing table is created from
 ''' DbTable.GenerateDDL; for an existing table, missing columns are added and differing ones are
-''' modified with DbColumn.GenerateDDL. Nothing is dropped. Every step and every failure goes to
-''' Logs (AlertMode 0 info, 1 warning, 2 success, 3 error); failures are logged, never thrown.
+''' modified with DbColumn.GenerateDDL. Nothing is dropped. Every step goes to Logs (AlertMode 0
+''' info, 1 warning, 2 success); a failure is thrown to the caller with the server's message.
 ''' </summary>
 Public Class DatabaseSyncEngine
 
@@ -22,60 +22,48 @@ Public Class DatabaseSyncEngine
     Public Sub SyncTable(table As DbTable)
         If table Is Nothing OrElse String.IsNullOrWhiteSpace(table.Name) Then Exit Sub
 
-        Try
-            Using conn As New MySqlConnection(_connectionString)
-                conn.Open()
+        Using conn As New MySqlConnection(_connectionString)
+            conn.Open()
 
-                Dim dbColumns = ReadColumns(conn, table.Name)
+            Dim dbColumns = ReadColumns(conn, table.Name)
 
-                ' A table always has at least one column, so no rows means the table is missing.
-                If dbColumns.Count = 0 Then
-                    Execute(conn, table.GenerateDDL(), $"Table `{table.Name}` created.")
-                    Exit Sub
+            ' A table always has at least one column, so no rows means the table is missing.
+            If dbColumns.Count = 0 Then
+                Execute(conn, table.GenerateDDL(), $"Table `{table.Name}` created.")
+                Exit Sub
+            End If
+
+            Dim changes = 0
+            For Each col In table.Columns
+                Dim row As Dictionary(Of String, Object) = Nothing
+                If Not dbColumns.TryGetValue(col.Name, row) Then
+                    changes += 1
+                    Execute(conn, $"ALTER TABLE `{table.Name}` ADD COLUMN {col.GenerateDDL()}", $"Column `{table.Name}`.`{col.Name}` added.")
+                ElseIf Not ColumnMatches(col, row) Then
+                    changes += 1
+                    Execute(conn, $"ALTER TABLE `{table.Name}` MODIFY COLUMN {col.GenerateDDL()}", $"Column `{table.Name}`.`{col.Name}` modified.")
                 End If
+            Next
 
-                Dim changes = 0
-                For Each col In table.Columns
-                    Dim row As DataRow = Nothing
-                    If Not dbColumns.TryGetValue(col.Name, row) Then
-                        changes += 1
-                        Execute(conn, $"ALTER TABLE `{table.Name}` ADD COLUMN {col.GenerateDDL()}", $"Column `{table.Name}`.`{col.Name}` added.")
-                    ElseIf Not ColumnMatches(col, row) Then
-                        changes += 1
-                        Execute(conn, $"ALTER TABLE `{table.Name}` MODIFY COLUMN {col.GenerateDDL()}", $"Column `{table.Name}`.`{col.Name}` modified.")
-                    End If
-                Next
+            ' Columns the model no longer has are reported and left in place.
+            For Each name In dbColumns.Keys
+                If Not table.Columns.Any(Function(c) String.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) Then
+                    Log($"Column `{table.Name}`.`{name}` exists only in the database; left unchanged.", 1)
+                End If
+            Next
 
-                ' Columns the model no longer has are reported and left in place.
-                For Each name In dbColumns.Keys
-                    If Not table.Columns.Any(Function(c) String.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) Then
-                        Log($"Column `{table.Name}`.`{name}` exists only in the database; left unchanged.", 1)
-                    End If
-                Next
-
-                If changes = 0 Then Log($"Table `{table.Name}` is up to date.", 0)
-            End Using
-        Catch ex As Exception
-            Log($"Table `{table.Name}`: {ex.Message}", 3)
-        End Try
+            If changes = 0 Then Log($"Table `{table.Name}` is up to date.", 0)
+        End Using
     End Sub
 
-    Private Function ReadColumns(conn As MySqlConnection, tableName As String) As Dictionary(Of String, DataRow)
-        Dim result As New Dictionary(Of String, DataRow)(StringComparer.OrdinalIgnoreCase)
+    Private Function ReadColumns(conn As MySqlConnection, tableName As String) As Dictionary(Of String, Dictionary(Of String, Object))
+        Dim result As New Dictionary(Of String, Dictionary(Of String, Object))(StringComparer.OrdinalIgnoreCase)
         Dim sql = "SELECT COLUMN_NAME, DATA_TYPE, COLUMN_TYPE, IS_NULLABLE, COLUMN_DEFAULT, EXTRA, COLUMN_COMMENT, COLUMN_KEY " &
                   "FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = @schema AND TABLE_NAME = @table ORDER BY ORDINAL_POSITION"
 
-        Using cmd As New MySqlCommand(sql, conn)
-            cmd.Parameters.AddWithValue("@schema", _dbName)
-            cmd.Parameters.AddWithValue("@table", tableName)
-            Dim dt As New DataTable()
-            Using da As New MySqlDataAdapter(cmd)
-                da.Fill(dt)
-            End Using
-            For Each row As DataRow In dt.Rows
-                result(DatabaseReverseEngineer.AsText(row("COLUMN_NAME"))) = row
-            Next
-        End Using
+        For Each row In DatabaseReverseEngineer.Rows(conn, _dbName, sql, tableName)
+            result(DatabaseReverseEngineer.AsText(row("COLUMN_NAME"))) = row
+        Next
 
         Return result
     End Function
@@ -86,7 +74,7 @@ Public Class DatabaseSyncEngine
     ''' its primary key columns, the implicit NULL default), the column still counts as equal, so a
     ''' table just created from the model needs no modify.
     ''' </summary>
-    Private Function ColumnMatches(col As DbColumn, row As DataRow) As Boolean
+    Private Function ColumnMatches(col As DbColumn, row As Dictionary(Of String, Object)) As Boolean
         Dim modelType = Text.RegularExpressions.Regex.Replace(If(col.DataType, "").Trim().ToLowerInvariant(), "\s+", " ") &
                         If(col.Length > 0, $"({col.Length})", "")
         Dim columnType = DatabaseReverseEngineer.AsText(row("COLUMN_TYPE")).ToLowerInvariant()
@@ -159,14 +147,10 @@ Public Class DatabaseSyncEngine
     End Function
 
     Private Sub Execute(conn As MySqlConnection, sql As String, successMessage As String)
-        Try
-            Using cmd As New MySqlCommand(sql, conn)
-                cmd.ExecuteNonQuery()
-            End Using
-            Log(successMessage, 2)
-        Catch ex As Exception
-            Log($"{ex.Message} -- {sql.Trim()}", 3)
-        End Try
+        Using cmd As New MySqlCommand(sql, conn)
+            cmd.ExecuteNonQuery()
+        End Using
+        Log(successMessage, 2)
     End Sub
 
     Private Sub Log(info As String, alertMode As Integer)

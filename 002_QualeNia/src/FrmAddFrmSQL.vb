@@ -258,15 +258,9 @@ Public Class FrmAddFrmSQL
         End If
 
         ' Izņem iekavas no datu tipa (piem. "varchar(255)" -> "VARCHAR")
-        Dim openPar = typeDef.IndexOf("("c)
-        If openPar > -1 Then
-            ' A single number is kept as the length, so "varchar(255)" becomes "VARCHAR" with
-            ' length 255; a list such as "decimal(10,2)" is dropped and leaves the length 0.
-            col.DataType = typeDef.Substring(0, openPar).Trim().ToUpper()
-            Integer.TryParse(typeDef.Substring(openPar + 1).TrimEnd(")"c), col.Length)
-        Else
-            col.DataType = typeDef.Trim().ToUpper()
-        End If
+        ' A single number is kept as the length, so "varchar(255)" becomes "VARCHAR" with
+        ' length 255; a list such as "decimal(10,2)" or "enum('a','b')" stays whole in the type.
+        DatabaseReverseEngineer.SetType(col, typeDef)
 
         ' Meklē NOT NULL, AUTO_INCREMENT, DEFAULT
 

@@ -50,6 +50,14 @@ Public Class DbColumn
         ' Length check
         sb.Append(If(Length > 0, $"({Length})", ""))
 
+        ' Flags: ENUM and SET take their values in parentheses, other flags (UNSIGNED, ZEROFILL)
+        ' follow the type, and an ON UPDATE clause goes after DEFAULT.
+        Dim flagsAfterDefault As Boolean = Flags IsNot Nothing AndAlso Flags.TrimStart().StartsWith("ON UPDATE", StringComparison.OrdinalIgnoreCase)
+        If Not String.IsNullOrWhiteSpace(Flags) AndAlso Not flagsAfterDefault Then
+            Dim isValueList As Boolean = String.Equals(DataType, "ENUM", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(DataType, "SET", StringComparison.OrdinalIgnoreCase)
+            sb.Append(If(isValueList, $"({Flags})", " " & Flags))
+        End If
+
         ' Nullability
         sb.Append(If(NotNull, " NOT NULL", " NULL"))
 
@@ -61,7 +69,7 @@ Public Class DbColumn
             ' DefaultValue is inserted as written, so text defaults must carry their own quotes.
             sb.Append(" DEFAULT " & DefaultValue)
         End If
-        If Not String.IsNullOrWhiteSpace(Flags) Then
+        If flagsAfterDefault Then
             sb.Append(" " & Flags)
         End If
         If Not String.IsNullOrWhiteSpace(Comments) Then
