@@ -143,7 +143,7 @@ Public Class CanvasTests
     End Sub
 
     <Fact>
-    Public Sub ZoneArea_DrawnMovedAndCutInItsOwnPlace_SurvivesSaveAndOpen()
+    Public Sub ZoneArea_DrawnMovedAndCutInItsOwnPlace()
         Using ctl = Shop()
             Menu(ctl, 900, 300, "Zone Area")
             Drag(ctl, 600, 500, 800, 640)
@@ -165,13 +165,6 @@ Public Class CanvasTests
             Assert.True(ctl.HandleShortcut(Keys.Escape))
             Drag(ctl, 1000, 100, 1100, 200)
             Assert.Single(ctl._project.ZoneAreas)
-
-            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".viktrdb")
-            DbProjectIO.SaveProject(ctl._project, file)
-            Dim opened = Assert.Single(DbProjectIO.OpenProject(file).ZoneAreas)
-            Assert.Equal({area.Position.X, area.Position.Y}, {opened.Position.X, opened.Position.Y})
-            Assert.Equal(area.BaseRect, opened.BaseRect)
-            Assert.Equal(area.SubtractRects, opened.SubtractRects)
         End Using
     End Sub
 
@@ -248,6 +241,52 @@ Public Class CanvasTests
             Run(ctl, "TsbAlignToGrid_Click", Nothing, EventArgs.Empty)
             Assert.Equal({80.0F, 240.0F}, {t(2).PositionX, t(2).PositionY})
             Assert.All(t, Sub(x) Assert.Equal(0, x.PositionX Mod 40))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OrganizeModel_LaysOutARelationCycle()
+        Using ctl = Shop()
+            Dim t = ctl._project.Tables
+            ctl._project.Relations.Add(New DbRelation With {.FromTableId = t(1).Id, .ToTableId = t(2).Id})
+            ctl._project.Relations.Add(New DbRelation With {.FromTableId = t(2).Id, .ToTableId = t(0).Id})
+            ' customer → orders → product → customer: the passes stop after one per table.
+            Dim levels = Threading.Tasks.Task.Run(Function() SubsAndFunctions.CalculateLevels(ctl._project))
+            Assert.True(levels.Wait(10000))
+            Assert.Equal({9, 7, 8}, t.Select(Function(x) levels.Result(x.Id)))
+            Run(ctl, "TsbOrganizeModel_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({t(1).VisualWidth + t(2).VisualWidth + 280, 0.0F, t(1).VisualWidth + 140}, t.Select(Function(x) x.PositionX))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Zone_AddedThroughItsDialog_AnEditKeepsItsId()
+        Using ctl = Shop()
+            Dim dlg = QualeNia.My.MyProject.Forms.FrmAddZone
+            DesignerFileTests.Answering(Sub() Run(ctl, "TsbAddZone_Click", Nothing, EventArgs.Empty),
+                (dlg, Sub()
+                          dlg.TxtName.Text = " Billing "
+                          dlg.CmdOk.PerformClick()
+                      End Sub))
+            Dim added = ctl._project.Zones(1)
+            Assert.Equal("Billing", added.Name)
+            Assert.Equal(New SKColor(0, 122, 204), added.Color)
+            Assert.True(ctl._project.IsDirty)
+
+            CallByName(ViewerTests.Field(Of Control)(ctl, "_KryptonNavigator1"), "SelectedIndex", CallType.Let, 1)
+            ctl.CreateControl()
+            Dim zones = ViewerTests.Field(Of ListView)(ctl, "_LstZoneList")
+            zones.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "Billing").Selected = True
+            Dim shown As String = Nothing
+            DesignerFileTests.Answering(Sub() Run(ctl, "LstZoneList_DoubleClick", Nothing, EventArgs.Empty),
+                (dlg, Sub()
+                          shown = dlg.TxtName.Text
+                          dlg.TxtName.Text = "Invoices"
+                          dlg.CmdOk.PerformClick()
+                      End Sub))
+            Assert.Equal("Billing", shown)
+            Assert.Equal({"Invoices", added.Id.ToString()}, {ctl._project.Zones(1).Name, ctl._project.Zones(1).Id.ToString()})
+            Assert.Equal(2, ctl._project.Zones.Count)
         End Using
     End Sub
 

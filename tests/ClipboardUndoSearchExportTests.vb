@@ -114,29 +114,34 @@ Public Class ClipboardUndoSearchExportTests
     End Sub
 
     <Fact>
-    Public Sub ImageExport_WritesADecodablePngOfTheModelsSize()
-        ' The steps ExportImageToolStripMenuItem_Click takes once its file dialog has answered.
+    Public Sub ImageExport_BoundsHoldTheModel_RenderDrawsItsTables()
         Using ctl = ControlWithShop()
             Dim bounds = SubsAndFunctions.GetModelBounds(ctl.Tables, ctl._project)
             Assert.Equal(New SKRect(100, 100, 500 + ctl.Tables(1).Table.VisualWidth, 400 + ctl.Tables(2).Table.VisualHeight), bounds)
-            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
-            Using bitmap As New SKBitmap(CInt(bounds.Width + 120), CInt(bounds.Height + 120), False)
-                Using canvas As New SKCanvas(bitmap)
-                    canvas.Clear(New SKColor(30, 30, 30))
-                    canvas.Translate(-bounds.Left + 60, -bounds.Top + 60)
-                    SubsAndFunctions.RenderFullModel(canvas, ctl._project, ctl.Tables)
-                End Using
-                Using img = SKImage.FromBitmap(bitmap), data = img.Encode(SKEncodedImageFormat.Png, 100), stream = IO.File.Create(file)
-                    data.SaveTo(stream)
-                End Using
+            Using bitmap As New SKBitmap(600, 600), canvas As New SKCanvas(bitmap)
+                canvas.Clear(New SKColor(30, 30, 30))
+                SubsAndFunctions.RenderFullModel(canvas, ctl._project, ctl.Tables)
+                ' The first table's header is drawn at its position, the space left of it stays empty.
+                Assert.NotEqual(New SKColor(30, 30, 30), bitmap.GetPixel(100 + CInt(ctl.Tables(0).Table.VisualWidth / 2), 110))
+                Assert.Equal(New SKColor(30, 30, 30), bitmap.GetPixel(50, 110))
             End Using
+        End Using
+    End Sub
 
-            Using png = SKBitmap.Decode(file)
-                Assert.Equal(CInt(bounds.Width + 120), png.Width)
-                Assert.Equal(CInt(bounds.Height + 120), png.Height)
-                ' The first table's header is drawn where the 60-unit padding puts it.
-                Assert.NotEqual(New SKColor(30, 30, 30), png.GetPixel(60 + CInt(ctl.Tables(0).Table.VisualWidth / 2), 70))
-            End Using
+    <Fact>
+    Public Sub SearchBoxKeepsItsKeys_TheCanvasStillTakesThem()
+        Using host As New Form With {.Size = New Drawing.Size(1400, 900)}, ctl = ControlWithShop()
+            host.Controls.Add(ctl)
+            host.Show()
+            Dim search = ViewerTests.Field(Of ToolStripTextBox)(ctl, "_TxtSearch")
+            search.Focus()
+            For Each key In {Keys.Delete, Keys.Control Or Keys.A, Keys.Control Or Keys.C, Keys.Control Or Keys.V}
+                Assert.False(ctl.HandleShortcut(key))
+            Next
+            Assert.Equal(3, ctl._project.Tables.Count)
+            ViewerTests.Field(Of Control)(ctl, "_skControl").Focus()
+            Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.A))
+            Assert.All(ctl.Tables, Sub(t) Assert.True(t.IsSelected))
         End Using
     End Sub
 

@@ -1,4 +1,6 @@
 Imports System.Configuration
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports MySql.Data.MySqlClient
 Imports QualeNia
 Imports QualeNia.Ixdato.DatabaseDesigner.Core
@@ -62,6 +64,39 @@ Public Class DatabaseTests
         Dim third As New DatabaseSyncEngine(project.ConnectionString, project.DbName)
         third.SyncTable(customer)
         Assert.Equal(0, Assert.Single(third.Logs).AlertMode)
+
+        ' A table the server refuses reaches the caller with the server's message.
+        Dim refused = Table("broken", New DbColumn With {.Name = "x", .DataType = "NOSUCHTYPE"})
+        Assert.Contains("Unknown data type", Assert.ThrowsAny(Of MySqlException)(Sub() third.SyncTable(refused)).Message)
+    End Sub
+
+    Private Shared Sub Run(ctl As MainControl, handler As String)
+        GetType(MainControl).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {Nothing, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub ProjectSettings_SaveWritesTheFieldsAndMarksTheProjectDirty_CancelChangesNothing()
+        Using ctl As New MainControl()
+            Dim dlg = QualeNia.My.MyProject.Forms.FrmProjectInfo
+            Dim edit = Sub(answer As Button)
+                           DesignerFileTests.Answering(Sub() Run(ctl, "ToolStripButton3_Click"),
+                               (dlg, Sub()
+                                         dlg.TxtName.Text = "shop"
+                                         dlg.TxtDbName.Text = "shop_db"
+                                         dlg.NudDbPort.Value = 3307
+                                         dlg.ChkDbUseSSL.Checked = True
+                                         answer.PerformClick()
+                                     End Sub))
+                       End Sub
+            Dim before = ctl._project.DbName
+            edit(dlg.CmdCancel)
+            Assert.Equal(before, ctl._project.DbName)
+            Assert.False(ctl._project.IsDirty)
+            edit(dlg.CmdSave)
+            Dim p = ctl._project
+            Assert.Equal({"shop", "shop_db", "3307", "True"}, {p.Name, p.DbName, CStr(p.DbPort), CStr(p.DbUseSSL)})
+            Assert.True(p.IsDirty)
+        End Using
     End Sub
 
     <Fact>
@@ -100,6 +135,22 @@ Public Class DatabaseTests
         Dim fk = Assert.Single(purchase.Constraints)
         Assert.Equal(ConstraintType.ForeignKey, fk.Type)
         Assert.Equal({"customer_id", "customer", "id"}, {fk.Columns.Single(), fk.ReferenceTable, fk.ReferenceColumns.Single()})
+    End Sub
+
+    <Fact>
+    Public Sub ReverseEngineering_ReplacesTheModelsTablesAndItsRelations()
+        Dim project = ProjectOnNewDatabase("qn_test_reverse_model")
+        Scalar(project, "CREATE TABLE shelf (id INT PRIMARY KEY)")
+        Using ctl As New MainControl()
+            Dim a As New DbTable With {.Name = "a"}, b As New DbTable With {.Name = "b"}
+            project.Tables.AddRange({a, b})
+            project.Relations.Add(New DbRelation With {.FromTableId = a.Id, .ToTableId = b.Id})
+            ctl._project = project
+            Dim box = QualeNia.My.MyProject.Forms.FrmMsgBox
+            DesignerFileTests.Answering(Sub() Run(ctl, "TsbReverseEngeneering_Click"), (box, AddressOf box.CmdNo.PerformClick))
+            Assert.Equal("shelf", Assert.Single(project.Tables).Name)
+            Assert.Empty(project.Relations)
+        End Using
     End Sub
 
 End Class

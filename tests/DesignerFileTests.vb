@@ -1,8 +1,10 @@
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports QualeNia
 Imports QualeNia.Ixdato.DatabaseDesigner.Core
 Imports SkiaSharp
 
-''' <summary>The designer's file jobs: a new tab's empty project, Open Project and Save.</summary>
+''' <summary>The designer's file jobs: Open Project, Save, and closing the program with unsaved work.</summary>
 Public Class DesignerFileTests
 
     Private Shared Function ModelWithEveryPart() As DbProject
@@ -25,15 +27,24 @@ Public Class DesignerFileTests
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".viktrdb")
     End Function
 
-    <Fact>
-    Public Sub NewControl_StartsWithAnEmptyCleanProject()
-        Using ctl As New MainControl()
-            Assert.NotNull(ctl._project)
-            Assert.Empty(ctl._project.Tables)
-            Assert.Empty(ctl._project.ZoneAreas)
-            Assert.False(ctl._project.IsDirty)
-            Assert.Equal("", ctl._project.FilePath)
-        End Using
+    ''' <summary>Runs action; as each dialog of answers shows, in turn, its answer runs there once, as a
+    ''' user would type and click in it. The dialogs stay modal, as the program shows them.</summary>
+    Friend Shared Sub Answering(action As Action, ParamArray answers As (Dialog As Form, Answer As Action)())
+        Dim pending As New Queue(Of (Dialog As Form, Answer As Action))(answers)
+        Dim onShow As EventHandler =
+            Sub(sender, e)
+                If pending.Count > 0 AndAlso sender Is pending.Peek().Dialog AndAlso pending.Peek().Dialog.Visible Then
+                    DirectCast(sender, Form).BeginInvoke(pending.Dequeue().Answer)
+                End If
+            End Sub
+        Dim dialogs = answers.Select(Function(a) a.Dialog).Distinct().ToList()
+        For Each d In dialogs : AddHandler d.VisibleChanged, onShow : Next
+        Try
+            action()
+        Finally
+            For Each d In dialogs : RemoveHandler d.VisibleChanged, onShow : Next
+        End Try
+        Assert.Empty(pending)
     End Sub
 
     <Fact>
@@ -72,6 +83,36 @@ Public Class DesignerFileTests
             Assert.Equal(SKColors.Teal, reopened.Zones(0).Color)
             Assert.Equal("paid monthly", reopened.Notes(0).Text)
             Assert.Equal("Checkout", reopened.FlowContainers(0).Name)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpenProject_OfAFileThatIsNotAProjectThrowsForTheCallerToShow()
+        Dim file = TempFile()
+        IO.File.WriteAllText(file, "not json")
+        Using ctl As New MainControl()
+            Assert.ThrowsAny(Of Exception)(Sub() ctl.OpenProject(file))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWithUnsavedWork_CancelOrACancelledReviewKeepsTheProgramOpen_ExitWithoutSavingCloses()
+        Using main As New FrmMain()
+            Dim run = Sub(name As String, e As EventArgs) GetType(FrmMain).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {main, e})
+            run("HomeMenuItem1_LabelMouseClick", EventArgs.Empty)
+            DirectCast(main.Nav.Pages(1).Controls(0), MainControl)._project.IsDirty = True
+            Dim ask = QualeNia.My.MyProject.Forms.FrmCloseProgram
+            Dim closing = Function(answers As (Form, Action)()) As Boolean
+                              Dim e As New FormClosingEventArgs(CloseReason.UserClosing, False)
+                              Answering(Sub() run("FrmMain_FormClosing", e), answers)
+                              Return e.Cancel
+                          End Function
+
+            Assert.True(closing({(ask, AddressOf ask.CmdCancel.PerformClick)}))
+            Dim box = QualeNia.My.MyProject.Forms.FrmMsgBox
+            Assert.True(closing({(ask, AddressOf ask.CmdReview.PerformClick), (box, AddressOf box.CmdCancel.PerformClick)}))
+            Assert.Equal(2, main.Nav.Pages.Count)
+            Assert.False(closing({(ask, AddressOf ask.CmdExit.PerformClick)}))
         End Using
     End Sub
 

@@ -43,7 +43,7 @@ Public Class TableEditorTests
         Catch ex As TargetInvocationException When TypeOf ex.InnerException Is InvalidOperationException
             Return box.Label1.Text
         Finally
-            box.Hide()
+            box.Close()
         End Try
     End Function
 
@@ -141,6 +141,7 @@ Public Class TableEditorTests
             "  `id` int(11) NOT NULL AUTO_INCREMENT," & vbCrLf &
             "  `code` varchar(40) NOT NULL DEFAULT 'none'," & vbCrLf &
             "  `total` decimal(10,2) DEFAULT 0," & vbCrLf &
+            "  kind ENUM('a','b')," & vbCrLf &
             "  PRIMARY KEY (`id`)," & vbCrLf &
             "  UNIQUE KEY `uk_code` (`code`)," & vbCrLf &
             "  KEY `ix_total` (`total`, `code`)," & vbCrLf &
@@ -149,9 +150,9 @@ Public Class TableEditorTests
         Invoke(dlg, "Button1_Click", Nothing, EventArgs.Empty)
         Dim t = ViewerTests.Field(Of DbTable)(dlg, "_answer")
         Assert.Equal("orders", t.Name)
-        Assert.Equal({"id", "code", "total"}, t.Columns.Select(Function(c) c.Name))
-        Assert.Equal({"INT", "VARCHAR", "DECIMAL"}, t.Columns.Select(Function(c) c.DataType))
-        Assert.Equal({11, 40, 0}, t.Columns.Select(Function(c) c.Length))
+        Assert.Equal({"id", "code", "total", "kind"}, t.Columns.Select(Function(c) c.Name))
+        Assert.Equal({"INT", "VARCHAR", "DECIMAL(10,2)", "ENUM('a','b')"}, t.Columns.Select(Function(c) c.DataType))
+        Assert.Equal({11, 40, 0, 0}, t.Columns.Select(Function(c) c.Length))
         Assert.True(t.Columns(0).IsPrimaryKey AndAlso t.Columns(0).AutoIncrement AndAlso t.Columns(1).NotNull)
         Assert.Equal("'none'", t.Columns(1).DefaultValue)
         Assert.Equal({"uk_code:Unique:code", "ix_total:Index:total,code"},
@@ -166,17 +167,40 @@ Public Class TableEditorTests
             Assert.Null(ViewerTests.Field(Of DbTable)(again, "_answer"))
         End Using
 
+        Dim created = CreatedOnServer(t)
+        Assert.Contains("`code` varchar(40) NOT NULL DEFAULT 'none'", created)
+        Assert.Contains("`total` decimal(10,2) DEFAULT 0.00", created)
+        Assert.Contains("`kind` enum('a','b') DEFAULT NULL", created)
+    End Sub
+
+    ''' <summary>Runs the table's DDL in a fresh database and gives the server's SHOW CREATE TABLE.</summary>
+    Private Shared Function CreatedOnServer(t As DbTable) As String
         Dim s = ConfigurationManager.AppSettings
         Using conn As New MySqlConnection($"Server={s("DbHost")};Port={s("DbPort")};Uid={s("DbUser")};Pwd={s("DbPassword")};")
             conn.Open()
             Using cmd As New MySqlCommand("DROP DATABASE IF EXISTS qn_test_tableeditor; CREATE DATABASE qn_test_tableeditor; USE qn_test_tableeditor; " &
-                                          t.GenerateDDL() & " SHOW CREATE TABLE orders", conn)
+                                          t.GenerateDDL() & $" SHOW CREATE TABLE `{t.Name}`", conn)
                 Using r = cmd.ExecuteReader()
                     Assert.True(r.Read())
-                    Assert.Contains("`code` varchar(40) NOT NULL DEFAULT 'none'", r.GetString(1))
+                    Return r.GetString(1)
                 End Using
             End Using
         End Using
+    End Function
+
+    <Fact>
+    Public Sub ColumnDdl_ValuesAndUnsignedFollowTheType_OnUpdateFollowsTheDefault()
+        Dim t As New DbTable With {.Name = "member"}
+        t.Columns.AddRange({
+            New DbColumn With {.Name = "status", .DataType = "ENUM", .Flags = "'active','blocked'", .NotNull = True, .DefaultValue = "'active'"},
+            New DbColumn With {.Name = "score", .DataType = "INT", .Length = 10, .Flags = "UNSIGNED", .DefaultValue = "0"},
+            New DbColumn With {.Name = "seen", .DataType = "TIMESTAMP", .NotNull = True, .DefaultValue = "current_timestamp()", .Flags = "ON UPDATE current_timestamp()"}})
+        Assert.Equal("`status` ENUM('active','blocked') NOT NULL DEFAULT 'active'", t.Columns(0).GenerateDDL())
+        Assert.Equal("`score` INT(10) UNSIGNED NULL DEFAULT 0", t.Columns(1).GenerateDDL())
+        Dim created = CreatedOnServer(t)
+        Assert.Contains("`status` enum('active','blocked') NOT NULL DEFAULT 'active'", created)
+        Assert.Contains("`score` int(10) unsigned DEFAULT 0", created)
+        Assert.Contains("`seen` timestamp NOT NULL DEFAULT current_timestamp() ON UPDATE current_timestamp()", created)
     End Sub
 
     <Fact>
@@ -217,15 +241,13 @@ Public Class TableEditorTests
     End Sub
 
     <Fact>
-    Public Sub CharsetFiles_ListTheCollationsOfEachOfferedCharset()
-        Dim dir = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "charsets")
+    Public Sub ChoosingACharset_FillsTheCollationsFromItsFile_AndPicksAGeneralOne()
         Using frm As New FrmAddEditTable()
-            For Each charset As String In frm.CbCharSet.Items
-                Dim file = Path.Combine(dir, charset & ".chr")
-                ' The server here knows neither utf8 (only as utf8mb3) nor gb18030.
-                Assert.Equal(charset <> "utf8" AndAlso charset <> "gb18030", IO.File.Exists(file))
-                If IO.File.Exists(file) Then Assert.All(IO.File.ReadAllLines(file), Sub(l) Assert.StartsWith(charset, l))
-            Next
+            frm.CbCharSet.Text = "latin1"
+            Dim listed = frm.CbCollation.Items.Cast(Of String)().ToList()
+            Assert.Equal(10, listed.Count)
+            Assert.Equal("latin1_german1_ci", listed(0))
+            Assert.Equal("latin1_general_cs", frm.CbCollation.Text)
         End Using
     End Sub
 

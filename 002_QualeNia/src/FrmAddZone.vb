@@ -9,33 +9,33 @@ Public Class FrmAddZone
     ''' Nothing asks for a new zone. On OK a new DbZone is returned; an edited zone keeps its Id
     ''' and alpha, and the passed-in zone is left untouched. Cancel or closing returns Nothing.
     ''' </summary>
-    Public Shared Function ShowMe(zone As DbZone) As DbZone
-        Using frm As New FrmAddZone
-            Dim alpha As Byte = 255
-            If zone Is Nothing Then
-                frm.Text = "Add Zone"
-                frm.HsvColorPicker1.SelectedColor = Color.FromArgb(0, 122, 204)
-            Else
-                frm.Text = "Edit Zone"
-                frm.TxtName.Text = zone.Name
-                frm.HsvColorPicker1.SelectedColor = Color.FromArgb(zone.Color.Red, zone.Color.Green, zone.Color.Blue)
-                alpha = zone.Color.Alpha
-            End If
-            frm.UpdateState()
+    Public Function ShowMe(zone As DbZone) As DbZone
+        ' The default instance is reused, so the name and colour of an earlier use are reset here.
+        Dim alpha As Byte = 255
+        If zone Is Nothing Then
+            Me.Text = "Add Zone"
+            TxtName.Text = ""
+            HsvColorPicker1.SelectedColor = Color.FromArgb(0, 122, 204)
+        Else
+            Me.Text = "Edit Zone"
+            TxtName.Text = zone.Name
+            HsvColorPicker1.SelectedColor = Color.FromArgb(zone.Color.Red, zone.Color.Green, zone.Color.Blue)
+            alpha = zone.Color.Alpha
+        End If
+        UpdateState()
 
-            If frm.ShowDialog() <> DialogResult.OK Then Return Nothing
+        If Me.ShowDialog() <> DialogResult.OK Then Return Nothing
 
-            Dim c As Color = frm.HsvColorPicker1.SelectedColor
-            Dim result As New DbZone With {
-                .Name = frm.TxtName.Text.Trim(),
-                .Color = New SKColor(c.R, c.G, c.B, alpha)
-            }
-            If zone IsNot Nothing Then result.Id = zone.Id
-            Return result
-        End Using
+        Dim c As Color = HsvColorPicker1.SelectedColor
+        Dim result As New DbZone With {
+            .Name = TxtName.Text.Trim(),
+            .Color = New SKColor(c.R, c.G, c.B, alpha)
+        }
+        If zone IsNot Nothing Then result.Id = zone.Id
+        Return result
     End Function
 
-    Private Sub UpdateState() Handles TxtName.TextChanged, HsvColorPicker1.ColorChanged
+    Private Sub UpdateState() Handles HsvColorPicker1.ColorChanged
         PnlPreview.BackColor = HsvColorPicker1.SelectedColor
     End Sub
 End Class

@@ -17,20 +17,20 @@ Public Class FrmCloseProgram
         rmSaveOneOrAll
     End Enum
 
-    Public Shared Function ShowMessage(Prompt As String, QuestionMode As EQuestionMode) As EResponseMode
-        Using frm As New FrmCloseProgram
-            frm.Label1.Text = Prompt
-            ' One unsaved project is saved or reviewed alone; several are handled all together.
-            If QuestionMode = EQuestionMode.qmSaveOneAndExit Then
-                frm.CmdSave.Text = "Save"
-                frm.CmdReview.Text = "Review project"
-            Else
-                frm.CmdSave.Text = "Save all"
-                frm.CmdReview.Text = "Review projects"
-            End If
-            frm.ShowDialog()
-            Return frm._Answer
-        End Using
+    Public Function ShowMessage(Prompt As String, QuestionMode As EQuestionMode) As EResponseMode
+        ' The default instance is reused, so an answer from an earlier use must not come back.
+        _Answer = EResponseMode.rmCancel
+        Label1.Text = Prompt
+        ' One unsaved project is saved or reviewed alone; several are handled all together.
+        If QuestionMode = EQuestionMode.qmSaveOneAndExit Then
+            CmdSave.Text = "Save"
+            CmdReview.Text = "Review project"
+        Else
+            CmdSave.Text = "Save all"
+            CmdReview.Text = "Review projects"
+        End If
+        Me.ShowDialog()
+        Return _Answer
     End Function
 
     Private Sub CmdSave_Click(sender As Object, e As EventArgs) Handles CmdSave.Click

@@ -6,14 +6,13 @@ Public Class FrmProjectInfo
 
     Private _project As DbProject
 
-    Public Shared Sub ShowProjectInfo(project As DbProject)
+    Public Sub ShowProjectInfo(project As DbProject)
         If project Is Nothing Then Exit Sub
 
-        Using dlg As New FrmProjectInfo()
-            dlg._project = project
-            dlg.LoadFields()
-            dlg.ShowDialog()
-        End Using
+        ' The default instance is reused, so every field is loaded again from this project.
+        _project = project
+        LoadFields()
+        Me.ShowDialog()
     End Sub
 
     Private Sub LoadFields()

@@ -4,10 +4,6 @@
 ''' </summary>
 Public Class HomeMenuItem
 
-    ''' <summary>
-    ''' The location in e is given in this control's coordinates, also for clicks on the icon or
-    ''' the caption.
-    ''' </summary>
     Public Event LabelMouseClick As MouseEventHandler
 
     Public Property LabelImage As Image
@@ -29,8 +25,6 @@ Public Class HomeMenuItem
     End Property
 
     Private Sub Part_MouseClick(sender As Object, e As MouseEventArgs) Handles Me.MouseClick, PictureBox1.MouseClick, Label1.MouseClick
-        Dim pt As Point = e.Location
-        If sender IsNot Me Then pt = Me.PointToClient(DirectCast(sender, Control).PointToScreen(pt))
-        RaiseEvent LabelMouseClick(Me, New MouseEventArgs(e.Button, e.Clicks, pt.X, pt.Y, e.Delta))
+        RaiseEvent LabelMouseClick(Me, e)
     End Sub
 End Class

@@ -8,7 +8,6 @@ Partial Public Class MainControl
     Inherits System.Windows.Forms.UserControl
 
 #Region "Declarations"
-    Private Const BaseGridSize As Single = 40.0F
 #End Region
 
     ''' <summary>

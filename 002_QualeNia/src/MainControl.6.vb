@@ -5,6 +5,10 @@ Partial Public Class MainControl
     Inherits UserControl
 #Region "Declarations"
 
+    ''' <summary>
+    ''' Grid step for node snapping, and also the minimum width and height of a zone cut.
+    ''' </summary>
+    Private Const BaseGridSize As Single = 40
 
 #End Region
 
