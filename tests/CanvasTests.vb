@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports QualeNia
 Imports QualeNia.Ixdato.DatabaseDesigner.Core
@@ -30,7 +29,7 @@ Public Class CanvasTests
     End Function
 
     Private Shared Sub Run(ctl As MainControl, name As String, ParamArray args() As Object)
-        GetType(MainControl).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, args)
+        ViewerTests.Invoke(ctl, name, args)
     End Sub
 
     Private Shared Sub Mouse(ctl As MainControl, handler As String, x As Single, y As Single, Optional button As MouseButtons = MouseButtons.Left)

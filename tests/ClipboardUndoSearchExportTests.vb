@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports QualeNia
 Imports QualeNia.Ixdato.DatabaseDesigner.Core
@@ -29,7 +28,7 @@ Public Class ClipboardUndoSearchExportTests
     End Function
 
     Private Shared Sub Click(ctl As MainControl, handler As String)
-        GetType(MainControl).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {Nothing, EventArgs.Empty})
+        ViewerTests.Invoke(ctl, handler, Nothing, EventArgs.Empty)
     End Sub
 
     Private Shared Function Listed(ctl As MainControl) As Integer
@@ -88,7 +87,7 @@ Public Class ClipboardUndoSearchExportTests
         Using ctl = ControlWithShop()
             ctl.CreateControl()
             ViewerTests.Field(Of ToolStripTextBox)(ctl, "_TxtSearch").Text = "BUYERS"
-            GetType(MainControl).GetMethod("TxtSearch_KeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {Nothing, New KeyEventArgs(Keys.Return)})
+            ViewerTests.Invoke(ctl, "TxtSearch_KeyUp", Nothing, New KeyEventArgs(Keys.Return))
 
             Dim hit = ViewerTests.Field(Of ListView)(ctl, "_LstSearch").Items.Cast(Of ListViewItem).Single()
             Assert.Equal("Table", hit.Text)

@@ -1,5 +1,4 @@
 Imports System.Configuration
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports MySql.Data.MySqlClient
 Imports QualeNia
@@ -70,16 +69,12 @@ Public Class DatabaseTests
         Assert.Contains("Unknown data type", Assert.ThrowsAny(Of MySqlException)(Sub() third.SyncTable(refused)).Message)
     End Sub
 
-    Private Shared Sub Run(ctl As MainControl, handler As String)
-        GetType(MainControl).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {Nothing, EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub ProjectSettings_SaveWritesTheFieldsAndMarksTheProjectDirty_CancelChangesNothing()
         Using ctl As New MainControl()
             Dim dlg = QualeNia.My.MyProject.Forms.FrmProjectInfo
             Dim edit = Sub(answer As Button)
-                           DesignerFileTests.Answering(Sub() Run(ctl, "ToolStripButton3_Click"),
+                           DesignerFileTests.Answering(Sub() ViewerTests.Invoke(ctl, "ToolStripButton3_Click", Nothing, EventArgs.Empty),
                                (dlg, Sub()
                                          dlg.TxtName.Text = "shop"
                                          dlg.TxtDbName.Text = "shop_db"
@@ -147,7 +142,7 @@ Public Class DatabaseTests
             project.Relations.Add(New DbRelation With {.FromTableId = a.Id, .ToTableId = b.Id})
             ctl._project = project
             Dim box = QualeNia.My.MyProject.Forms.FrmMsgBox
-            DesignerFileTests.Answering(Sub() Run(ctl, "TsbReverseEngeneering_Click"), (box, AddressOf box.CmdNo.PerformClick))
+            DesignerFileTests.Answering(Sub() ViewerTests.Invoke(ctl, "TsbReverseEngeneering_Click", Nothing, EventArgs.Empty), (box, AddressOf box.CmdNo.PerformClick))
             Assert.Equal("shelf", Assert.Single(project.Tables).Name)
             Assert.Empty(project.Relations)
         End Using

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports QualeNia
 Imports QualeNia.Ixdato.DatabaseDesigner.Core
@@ -98,13 +97,12 @@ Public Class DesignerFileTests
     <Fact>
     Public Sub ClosingWithUnsavedWork_CancelOrACancelledReviewKeepsTheProgramOpen_ExitWithoutSavingCloses()
         Using main As New FrmMain()
-            Dim run = Sub(name As String, e As EventArgs) GetType(FrmMain).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {main, e})
-            run("HomeMenuItem1_LabelMouseClick", EventArgs.Empty)
+            ViewerTests.Invoke(main, "HomeMenuItem1_LabelMouseClick", main, EventArgs.Empty)
             DirectCast(main.Nav.Pages(1).Controls(0), MainControl)._project.IsDirty = True
             Dim ask = QualeNia.My.MyProject.Forms.FrmCloseProgram
             Dim closing = Function(answers As (Form, Action)()) As Boolean
                               Dim e As New FormClosingEventArgs(CloseReason.UserClosing, False)
-                              Answering(Sub() run("FrmMain_FormClosing", e), answers)
+                              Answering(Sub() ViewerTests.Invoke(main, "FrmMain_FormClosing", main, e), answers)
                               Return e.Cancel
                           End Function
 

@@ -10,15 +10,11 @@ Imports QualeNia.Ixdato.DatabaseDesigner.Core
 ''' (FrmDDLTableShow). No dialog is run modally: a form already shown makes ShowDialog throw at once.</summary>
 Public Class TableEditorTests
 
-    Private Shared Function Invoke(owner As Object, name As String, ParamArray args As Object()) As Object
-        Return owner.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(owner, args)
-    End Function
-
     ''' <summary>The editor as ShowForm prepares it, without showing it.</summary>
     Private Shared Function Editor(table As DbTable, name As String) As FrmAddEditTable
         Dim frm As New FrmAddEditTable()
         GetType(FrmAddEditTable).GetField("_workingTable", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, table)
-        Invoke(frm, "InitializeForm")
+        ViewerTests.Invoke(frm, "InitializeForm")
         frm.TxtTableName.Text = name
         Return frm
     End Function
@@ -38,7 +34,7 @@ Public Class TableEditorTests
         Dim box = QualeNia.My.MyProject.Forms.FrmMsgBox
         box.Show()
         Try
-            Invoke(frm, "ToolStripButton3_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "ToolStripButton3_Click", Nothing, EventArgs.Empty)
             Return Nothing
         Catch ex As TargetInvocationException When TypeOf ex.InnerException Is InvalidOperationException
             Return box.Label1.Text
@@ -62,7 +58,7 @@ Public Class TableEditorTests
         Using frm = Editor(New DbTable(), "customers")
             Dim t = ViewerTests.Field(Of DbTable)(frm, "_workingTable")
             For i = 1 To 5
-                Invoke(frm, "TsbColumnsAdd_Click", Nothing, EventArgs.Empty)
+                ViewerTests.Invoke(frm, "TsbColumnsAdd_Click", Nothing, EventArgs.Empty)
             Next
             Dim lv = frm.LvColumns
             EditCell(lv, frm.TxtColumnsCellEditor, 1, 1, "email")
@@ -72,29 +68,29 @@ Public Class TableEditorTests
             EditCell(lv, frm.TxtColumnsCellEditor, 2, 8, "nobody")
             EditCell(lv, frm.TxtColumnsCellEditor, 2, 9, "it's the name")
             EditCell(lv, frm.TxtColumnsCellEditor, 2, 1, "full_name")
-            Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(2), 4))
+            ViewerTests.Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(2), 4))
             lv.Items(4).Selected = True
-            Invoke(frm, "TsbColumsRemove_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "TsbColumsRemove_Click", Nothing, EventArgs.Empty)
             lv.Items(3).Selected = True
-            Invoke(frm, "LvColumns_KeyUp", lv, New KeyEventArgs(Keys.Delete))
+            ViewerTests.Invoke(frm, "LvColumns_KeyUp", lv, New KeyEventArgs(Keys.Delete))
             lv.Items(2).Selected = True
-            Invoke(frm, "TsbUp_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "TsbUp_Click", Nothing, EventArgs.Empty)
             Assert.Equal({"id_customer", "full_name", "email"}, t.Columns.Select(Function(c) c.Name))
-            Invoke(frm, "TsbDown_Click", Nothing, EventArgs.Empty)
-            Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(1), 6))
+            ViewerTests.Invoke(frm, "TsbDown_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(1), 6))
             Assert.Equal("email", t.Columns(0).Name)
-            Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(1), 6))
+            ViewerTests.Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(1), 6))
 
-            Invoke(frm, "TsbIndexAdd_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "TsbIndexAdd_Click", Nothing, EventArgs.Empty)
             EditCell(frm.LvIndexes, frm.TxtIndexesCellEditor, 1, 1, "ix_email")
             EditCell(frm.LvIndexes, frm.CbIndexTypeCellEditor, 1, 2, "UNIQUE")
             EditCell(frm.LvIndexes, frm.CbIndexTypeCellEditor, 1, 2, "INDEX")
             frm.LvIndexes.Items(1).Selected = True
             lv.SelectedItems.Clear()
             lv.Items(1).Selected = True
-            Invoke(frm, "LstIndexColumns_DragDrop", frm.LstIndexColumns,
+            ViewerTests.Invoke(frm, "LstIndexColumns_DragDrop", frm.LstIndexColumns,
                    New DragEventArgs(New DataObject(lv.SelectedItems), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
-            Invoke(frm, "TsbStandardInsertAdd_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "TsbStandardInsertAdd_Click", Nothing, EventArgs.Empty)
             EditCell(frm.LvStandardInsert, frm.TxtStandardInsertCellEditor, 0, 2, "Ann")
 
             frm.CbTableType.Text = "MYISAM"
@@ -147,7 +143,7 @@ Public Class TableEditorTests
             "  KEY `ix_total` (`total`, `code`)," & vbCrLf &
             "  CONSTRAINT `fk_x` FOREIGN KEY (`id`) REFERENCES `other` (`id`)" & vbCrLf &
             ") ENGINE=InnoDB DEFAULT CHARSET=utf8mb4 COLLATE=utf8mb4_unicode_ci;")
-        Invoke(dlg, "Button1_Click", Nothing, EventArgs.Empty)
+        ViewerTests.Invoke(dlg, "Button1_Click", Nothing, EventArgs.Empty)
         Dim t = ViewerTests.Field(Of DbTable)(dlg, "_answer")
         Assert.Equal("orders", t.Name)
         Assert.Equal({"id", "code", "total", "kind"}, t.Columns.Select(Function(c) c.Name))

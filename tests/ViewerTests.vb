@@ -9,6 +9,11 @@ Public Class ViewerTests
         Return CType(owner.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(owner), T)
     End Function
 
+    ''' <summary>Calls a private method, such as an event handler, the way its event would.</summary>
+    Friend Shared Function Invoke(owner As Object, name As String, ParamArray args As Object()) As Object
+        Return owner.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(owner, args)
+    End Function
+
     Private Shared Function SavedProject() As String
         Dim zone As New DbZone With {.Name = "Sales", .Color = SkiaSharp.SKColors.OrangeRed}
         Dim customer As New DbTable With {.Name = "customer", .PositionX = 100, .PositionY = 100, .ZoneId = zone.Id}
