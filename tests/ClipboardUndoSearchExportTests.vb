@@ -64,6 +64,7 @@ Public Class ClipboardUndoSearchExportTests
     <Fact>
     Public Sub CtrlZ_RestoresTheModelBeforeACut_CtrlY_TheOneAfter()
         Using ctl = ControlWithShop()
+            ctl._project.Relations(0).IsLabelCollapsed = True
             ctl.Tables(1).IsSelected = True
             Click(ctl, "TsbCut_Click")
             Assert.Equal({"customer", "product"}, ctl._project.Tables.Select(Function(t) t.Name))
@@ -71,7 +72,7 @@ Public Class ClipboardUndoSearchExportTests
 
             Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Z))
             Assert.Equal({"customer", "orders", "product"}, ctl._project.Tables.Select(Function(t) t.Name))
-            Assert.Single(ctl._project.Relations)
+            Assert.True(Assert.Single(ctl._project.Relations).IsLabelCollapsed)
             Assert.Equal("restock monthly", Assert.Single(ctl._project.Notes).Text)
             Assert.Same(ctl._project.Tables(1), ctl.Tables.Single(Function(v) v.Table.Name = "orders").Table)
             Assert.Equal(3, Listed(ctl))
@@ -138,7 +139,7 @@ Public Class ClipboardUndoSearchExportTests
                 Assert.False(ctl.HandleShortcut(key))
             Next
             Assert.Equal(3, ctl._project.Tables.Count)
-            ViewerTests.Field(Of Control)(ctl, "_skControl").Focus()
+            ViewerTests.Invoke(ctl, "Canvas_MouseDown", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
             Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.A))
             Assert.All(ctl.Tables, Sub(t) Assert.True(t.IsSelected))
         End Using

@@ -42,16 +42,19 @@ Public Class DatabaseTests
     Public Sub SyncTable_CreatesMissingTablesThenAddsAndModifiesColumns()
         Dim project = ProjectOnNewDatabase("qn_test_sync")
         Dim customer = Table("customer", New DbColumn With {.Name = "id", .DataType = "INT", .IsPrimaryKey = True, .NotNull = True, .AutoIncrement = True},
-                                         New DbColumn With {.Name = "name", .DataType = "VARCHAR", .Length = 50})
+                                         New DbColumn With {.Name = "name", .DataType = "VARCHAR", .Length = 50},
+                                         New DbColumn With {.Name = "status", .DataType = "ENUM", .Flags = "'active','blocked'"},
+                                         New DbColumn With {.Name = "score", .DataType = "INT", .Length = 10, .Flags = "UNSIGNED"})
         Dim invoice = Table("invoice", New DbColumn With {.Name = "id", .DataType = "INT", .IsPrimaryKey = True, .NotNull = True})
 
         Dim first As New DatabaseSyncEngine(project.ConnectionString, project.DbName)
         first.SyncTable(customer)
         first.SyncTable(invoice)
         Assert.All(first.Logs, Sub(l) Assert.Equal(2, l.AlertMode))
-        Assert.Equal(3L, Convert.ToInt64(Scalar(project, "SELECT COUNT(*) FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'qn_test_sync'")))
+        Assert.Equal(5L, Convert.ToInt64(Scalar(project, "SELECT COUNT(*) FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'qn_test_sync'")))
 
         customer.Columns(1).Length = 120
+        customer.Columns(2).Flags = "'active','blocked','gone'"
         invoice.Columns.Add(New DbColumn With {.Name = "total", .DataType = "DECIMAL", .Length = 10})
         Dim second As New DatabaseSyncEngine(project.ConnectionString, project.DbName)
         second.SyncTable(customer)
@@ -59,6 +62,7 @@ Public Class DatabaseTests
         Assert.Contains(second.Logs, Function(l) l.AlertMode = 2 AndAlso l.Info.Contains("`customer`.`name` modified"))
         Assert.Contains(second.Logs, Function(l) l.AlertMode = 2 AndAlso l.Info.Contains("`invoice`.`total` added"))
         Assert.Equal("varchar(120)", Scalar(project, "SELECT COLUMN_TYPE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'qn_test_sync' AND COLUMN_NAME = 'name'"))
+        Assert.Equal("enum('active','blocked','gone')", Scalar(project, "SELECT COLUMN_TYPE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'qn_test_sync' AND COLUMN_NAME = 'status'"))
 
         Dim third As New DatabaseSyncEngine(project.ConnectionString, project.DbName)
         third.SyncTable(customer)

@@ -244,6 +244,8 @@ Public Class TableEditorTests
             Assert.Equal(10, listed.Count)
             Assert.Equal("latin1_german1_ci", listed(0))
             Assert.Equal("latin1_general_cs", frm.CbCollation.Text)
+            frm.CbCharSet.Text = "utf8"
+            Assert.Equal("utf8mb3_general_nopad_ci", frm.CbCollation.Text)
         End Using
     End Sub
 

@@ -13,6 +13,7 @@ Partial Public Class MainControl
         ' The point is converted to world space once and reused by every hit test below.
         Dim world = ScreenToWorld(New SKPoint(e.X, e.Y), Offset, Zoom)
         LstSearch.Visible = False
+        _skControl.Focus()
 
         Select Case e.Button
 

@@ -77,6 +77,7 @@ Public Class DbRelation
             .ToSide = Me.ToSide,
             .Type = Me.Type,
             .IsSelected = Me.IsSelected,
+            .IsLabelCollapsed = Me.IsLabelCollapsed,
             .LabelOffset = Me.LabelOffset,
             .IsHovered = Me.IsHovered,
             .LabelRadius = Me.LabelRadius,
