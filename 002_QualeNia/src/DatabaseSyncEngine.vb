@@ -75,13 +75,8 @@ Public Class DatabaseSyncEngine
     ''' table just created from the model needs no modify.
     ''' </summary>
     Private Function ColumnMatches(col As DbColumn, row As Dictionary(Of String, Object)) As Boolean
-        Dim dataType = Text.RegularExpressions.Regex.Replace(If(col.DataType, "").Trim().ToLowerInvariant(), "\s+", " ")
-        ' Flags as DbColumn.GenerateDDL writes them: ENUM/SET values in parentheses, others after
-        ' the type, and an ON UPDATE clause not in the type at all.
-        Dim flags = If(col.Flags, "").Trim().ToLowerInvariant()
-        If flags.StartsWith("on update") Then flags = ""
-        Dim modelType = dataType & If(col.Length > 0, $"({col.Length})", "") &
-                        If(flags = "", "", If(dataType = "enum" OrElse dataType = "set", $"({flags})", " " & flags))
+        Dim modelType = Text.RegularExpressions.Regex.Replace(If(col.DataType, "").Trim().ToLowerInvariant(), "\s+", " ") &
+                        If(col.Length > 0, $"({col.Length})", "") & col.FlagsAfterType().ToLowerInvariant()
         Dim columnType = DatabaseReverseEngineer.AsText(row("COLUMN_TYPE")).ToLowerInvariant()
 
         ' Base type against DATA_TYPE, with the aliases the server rewrites.

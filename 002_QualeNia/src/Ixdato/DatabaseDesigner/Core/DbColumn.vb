@@ -50,13 +50,8 @@ Public Class DbColumn
         ' Length check
         sb.Append(If(Length > 0, $"({Length})", ""))
 
-        ' Flags: ENUM and SET take their values in parentheses, other flags (UNSIGNED, ZEROFILL)
-        ' follow the type, and an ON UPDATE clause goes after DEFAULT.
-        Dim flagsAfterDefault As Boolean = Flags IsNot Nothing AndAlso Flags.TrimStart().StartsWith("ON UPDATE", StringComparison.OrdinalIgnoreCase)
-        If Not String.IsNullOrWhiteSpace(Flags) AndAlso Not flagsAfterDefault Then
-            Dim isValueList As Boolean = String.Equals(DataType, "ENUM", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(DataType, "SET", StringComparison.OrdinalIgnoreCase)
-            sb.Append(If(isValueList, $"({Flags})", " " & Flags))
-        End If
+        ' Flags follow the type, except an ON UPDATE clause, which goes after DEFAULT.
+        sb.Append(FlagsAfterType())
 
         ' Nullability
         sb.Append(If(NotNull, " NOT NULL", " NULL"))
@@ -69,7 +64,7 @@ Public Class DbColumn
             ' DefaultValue is inserted as written, so text defaults must carry their own quotes.
             sb.Append(" DEFAULT " & DefaultValue)
         End If
-        If flagsAfterDefault Then
+        If FlagsAfterDefault() Then
             sb.Append(" " & Flags)
         End If
         If Not String.IsNullOrWhiteSpace(Comments) Then
@@ -78,6 +73,21 @@ Public Class DbColumn
         End If
 
         Return sb.ToString()
+    End Function
+
+    ''' <summary>
+    ''' What GenerateDDL writes right after the type and length: ENUM and SET take their values in
+    ''' parentheses, other flags (UNSIGNED, ZEROFILL) follow after a space, and an ON UPDATE clause
+    ''' gives "". DatabaseSyncEngine compares the server's column type against this too.
+    ''' </summary>
+    Friend Function FlagsAfterType() As String
+        If String.IsNullOrWhiteSpace(Flags) OrElse FlagsAfterDefault() Then Return ""
+        Dim isValueList As Boolean = String.Equals(DataType, "ENUM", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(DataType, "SET", StringComparison.OrdinalIgnoreCase)
+        Return If(isValueList, $"({Flags})", " " & Flags)
+    End Function
+
+    Private Function FlagsAfterDefault() As Boolean
+        Return Flags IsNot Nothing AndAlso Flags.TrimStart().StartsWith("ON UPDATE", StringComparison.OrdinalIgnoreCase)
     End Function
 End Class
 End Namespace
