@@ -67,6 +67,9 @@ Public Class DatabaseTests
         Dim third As New DatabaseSyncEngine(project.ConnectionString, project.DbName)
         third.SyncTable(customer)
         Assert.Equal(0, Assert.Single(third.Logs).AlertMode)
+        customer.Columns(2).Flags = "'active','blocked'"
+        third.SyncTable(customer)
+        Assert.Equal("enum('active','blocked')", Scalar(project, "SELECT COLUMN_TYPE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'qn_test_sync' AND COLUMN_NAME = 'status'"))
 
         ' A table the server refuses reaches the caller with the server's message.
         Dim refused = Table("broken", New DbColumn With {.Name = "x", .DataType = "NOSUCHTYPE"})

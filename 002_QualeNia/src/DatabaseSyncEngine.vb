@@ -91,10 +91,12 @@ Public Class DatabaseSyncEngine
         If baseType <> DatabaseReverseEngineer.AsText(row("DATA_TYPE")).ToLowerInvariant() Then Return False
         If modelType.Contains("unsigned") <> columnType.Contains("unsigned") Then Return False
 
-        ' Lengths: only those the model writes, and only when the server keeps any.
+        ' Lengths: only those the model writes, and only when the server keeps any;
+        ' ENUM and SET values must match in full.
         Dim modelArgs = TypeArgs(modelType)
         Dim dbArgs = TypeArgs(columnType)
         If modelArgs IsNot Nothing AndAlso dbArgs IsNot Nothing Then
+            If (baseType = "enum" OrElse baseType = "set") AndAlso modelArgs.Length <> dbArgs.Length Then Return False
             For i = 0 To modelArgs.Length - 1
                 If i >= dbArgs.Length OrElse modelArgs(i) <> dbArgs(i) Then Return False
             Next
