@@ -62,14 +62,15 @@ Public Class DatabaseTests
         Assert.Contains(second.Logs, Function(l) l.AlertMode = 2 AndAlso l.Info.Contains("`customer`.`name` modified"))
         Assert.Contains(second.Logs, Function(l) l.AlertMode = 2 AndAlso l.Info.Contains("`invoice`.`total` added"))
         Assert.Equal("varchar(120)", Scalar(project, "SELECT COLUMN_TYPE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'qn_test_sync' AND COLUMN_NAME = 'name'"))
-        Assert.Equal("enum('active','blocked','gone')", Scalar(project, "SELECT COLUMN_TYPE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'qn_test_sync' AND COLUMN_NAME = 'status'"))
+        Dim statusType = Function() Scalar(project, "SELECT COLUMN_TYPE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'qn_test_sync' AND COLUMN_NAME = 'status'")
+        Assert.Equal("enum('active','blocked','gone')", statusType())
 
         Dim third As New DatabaseSyncEngine(project.ConnectionString, project.DbName)
         third.SyncTable(customer)
         Assert.Equal(0, Assert.Single(third.Logs).AlertMode)
         customer.Columns(2).Flags = "'active','blocked'"
         third.SyncTable(customer)
-        Assert.Equal("enum('active','blocked')", Scalar(project, "SELECT COLUMN_TYPE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'qn_test_sync' AND COLUMN_NAME = 'status'"))
+        Assert.Equal("enum('active','blocked')", statusType())
 
         ' A table the server refuses reaches the caller with the server's message.
         Dim refused = Table("broken", New DbColumn With {.Name = "x", .DataType = "NOSUCHTYPE"})
