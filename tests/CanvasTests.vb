@@ -52,6 +52,16 @@ Public Class CanvasTests
         Return ViewerTests.Field(Of Control)(ctl, "_skControl")
     End Function
 
+    ''' <summary>How often the canvas is invalidated while act runs.</summary>
+    Private Shared Function Repaints(ctl As MainControl, act As Action) As Integer
+        Dim count = 0
+        Dim counter As InvalidateEventHandler = Sub() count += 1
+        AddHandler Canvas(ctl).Invalidated, counter
+        act()
+        RemoveHandler Canvas(ctl).Invalidated, counter
+        Return count
+    End Function
+
     ''' <summary>The world point is drawn at the canvas centre.</summary>
     Private Shared Sub AssertCentred(ctl As MainControl, x As Single, y As Single)
         Assert.Equal(Canvas(ctl).Width / 2.0F, x * ctl.Zoom + ctl.Offset.X, 1)
@@ -144,18 +154,25 @@ Public Class CanvasTests
     <Fact>
     Public Sub ZoneArea_DrawnMovedAndCutInItsOwnPlace()
         Using ctl = Shop()
+            ctl.CreateControl()
             Menu(ctl, 900, 300, "Zone Area")
             Drag(ctl, 600, 500, 800, 640)
             Dim area = Assert.Single(ctl._project.ZoneAreas)
             Assert.Equal(New SKRect(600, 500, 800, 640), area.BaseRect)
+            Assert.True(ctl._project.IsDirty)
 
-            Drag(ctl, 650, 510, 690, 550)
+            ' Moving the zone, and dragging out a cut, repaint the canvas as the mouse goes.
+            Mouse(ctl, "MouseDown", 650, 510)
+            Assert.True(Repaints(ctl, Sub() Mouse(ctl, "MouseMove", 690, 550)) > 0)
+            Mouse(ctl, "MouseUp", 690, 550)
             Assert.Equal(New SKPoint(40, 40), area.Position)
             Assert.False(ctl.IsSelecting)
 
             ' Cut Zone snaps the zone to the grid; the cut, drawn in world space, is kept local to Position.
             Menu(ctl, 650, 550, "Cut Zone")
-            Drag(ctl, 760, 600, 880, 720)
+            Mouse(ctl, "MouseDown", 760, 600)
+            Assert.True(Repaints(ctl, Sub() Mouse(ctl, "MouseMove", 880, 720)) > 0)
+            Mouse(ctl, "MouseUp", 880, 720)
             Assert.Equal(New SKRect(600, 480, 800, 640), area.BaseRect)
             Assert.Equal(New SKRect(720, 560, 840, 680), Assert.Single(area.SubtractRects))
 
@@ -173,6 +190,14 @@ Public Class CanvasTests
             Menu(ctl, 900, 300, "Note")
             Dim note = Assert.Single(ctl._project.Notes)
             Assert.Same(note, Assert.Single(ctl.Notes))
+
+            ' A zone box sets the note's zone; Ctrl+Z gives the note back without it.
+            Mouse(ctl, "MouseDown", note.X + 10, note.Y + 6)
+            Mouse(ctl, "MouseUp", note.X + 10, note.Y + 6)
+            Assert.Equal(ctl._project.Zones(0).Id, note.ZoneId)
+            Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Z))
+            note = Assert.Single(ctl._project.Notes)
+            Assert.Null(note.ZoneId)
 
             Mouse(ctl, "MouseDoubleClick", 950, 380)
             Assert.Equal(1.5F, ctl.Zoom)

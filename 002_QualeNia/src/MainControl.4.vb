@@ -515,6 +515,7 @@ Partial Public Class MainControl
                         ' 🔥 1) Проверяем клик по зоне
                         ' =====================================================
 
+                        Dim zoneIdBefore = note.ZoneId
                         If HitTestNoteZones(
                 note,
                 _project.Zones,
@@ -525,8 +526,12 @@ Partial Public Class MainControl
 
 
                             ' Переключаем отметку
-
+                            ' The hit test has already set the note's zone: the undo snapshot
+                            ' is taken with the zone it had before.
+                            Dim zoneIdChosen = note.ZoneId
+                            note.ZoneId = zoneIdBefore
                             SaveUndoState(_project)
+                            note.ZoneId = zoneIdChosen
 
                             ' A zone-box hit consumes the click and flags the project as changed.
                             _project.IsDirty = True

@@ -313,7 +313,7 @@ Partial Public Class MainControl
     )
             _tempCutRect = r
 
-            Me.Invalidate()
+            SubsAndFunctions.InvalidateAllPanels(_skControl, _miniMapControl)
             Exit Sub
         End If
 
@@ -329,7 +329,7 @@ Partial Public Class MainControl
 
             ' Subtracting the grab offset keeps the grabbed point under the cursor.
             _draggingZone.Position = New SKPoint(worldPos.X - _dragOffset.X, worldPos.Y - _dragOffset.Y)
-            Me.Invalidate()
+            SubsAndFunctions.InvalidateAllPanels(_skControl, _miniMapControl)
             Exit Sub
         End If
 

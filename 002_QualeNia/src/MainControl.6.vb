@@ -51,7 +51,7 @@ Partial Public Class MainControl
             _selectedZone = Nothing
             _project.IsDirty = True
             Cursor = Cursors.Default
-            Invalidate()
+            InvalidateAllPanels(_skControl, _miniMapControl)
             Exit Sub
         End If
 
@@ -76,8 +76,9 @@ Partial Public Class MainControl
             _creatingZone = False
             _zoneCreateMode = False
             _selectedZone = Nothing
+            _project.IsDirty = True
             Cursor = Cursors.Default
-            Invalidate()
+            InvalidateAllPanels(_skControl, _miniMapControl)
             Exit Sub
         End If
 
