@@ -253,6 +253,11 @@ Public Class CanvasTests
             Run(ctl, "ShowZoneMenu", ctl.Tables(0), Drawing.Point.Empty)
             ViewerTests.Field(Of CanvasContextMenu)(ctl, "_menu").Items.First(Function(i) i.Text = "Align Top").Action.Invoke()
             Assert.Equal({100.0F, 100.0F, 400.0F}, t.Select(Function(x) x.PositionY))
+            Assert.True(ctl._project.IsDirty)
+            Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Z))
+            Assert.Equal({100.0F, 130.0F, 400.0F}, ctl._project.Tables.Select(Function(x) x.PositionY))
+            Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Y))
+            t = ctl._project.Tables
 
             ' customer → orders: customer and product form column 0, orders column 1.
             Run(ctl, "TsbOrganizeModel_Click", Nothing, EventArgs.Empty)

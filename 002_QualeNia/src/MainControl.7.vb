@@ -316,9 +316,11 @@ Partial Public Class MainControl
                               If tbl.Table.PositionY < topY Then topY = tbl.Table.PositionY
                           Next
 
+                          SaveUndoState(_project)
                           For Each tbl In activeTables
                               tbl.Table.PositionY = topY
                           Next
+                          _project.IsDirty = True
                       End Sub
         })
 
@@ -337,9 +339,11 @@ Partial Public Class MainControl
                               If currentBottomY > bottomY Then bottomY = currentBottomY
                           Next
 
+                          SaveUndoState(_project)
                           For Each tbl In activeTables
                               tbl.Table.PositionY = bottomY - tbl.Table.VisualHeight
                           Next
+                          _project.IsDirty = True
                       End Sub
         })
 
@@ -355,9 +359,11 @@ Partial Public Class MainControl
                               If tbl.Table.PositionX < lateralX Then lateralX = tbl.Table.PositionX
                           Next
 
+                          SaveUndoState(_project)
                           For Each tbl In activeTables
                               tbl.Table.PositionX = lateralX
                           Next
+                          _project.IsDirty = True
                       End Sub
         })
 
@@ -375,9 +381,11 @@ Partial Public Class MainControl
                               If currentRightX > rightX Then rightX = currentRightX
                           Next
 
+                          SaveUndoState(_project)
                           For Each tbl In activeTables
                               tbl.Table.PositionX = rightX - tbl.Table.VisualWidth
                           Next
+                          _project.IsDirty = True
                       End Sub
         })
 
