@@ -241,6 +241,13 @@ Public Class CanvasTests
             Assert.True(SubsAndFunctions.HitTestFlowConnection(graph.Connections(0), onLine, ctl._project))
             Mouse(ctl, "MouseDoubleClick", onLine.X, onLine.Y)
             Assert.Equal(DecisionType.TrueBranch, Assert.Single(graph.Connections).Decision)
+
+            ' One Ctrl+Z brings the deleted connection back, the next one takes the second connection away.
+            Dim connections = Function() ctl._project.FlowContainers(0).Graphs(0).Connections.Count
+            Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Z))
+            Assert.Equal(2, connections())
+            Assert.True(ctl.HandleShortcut(Keys.Control Or Keys.Z))
+            Assert.Equal(1, connections())
         End Using
     End Sub
 

@@ -243,7 +243,6 @@ Partial Public Class MainControl
     End Sub
 
     Private Sub Canvas_MouseDoubleClick(sender As Object, e As MouseEventArgs)
-        SaveUndoState(_project)
         Dim worldPos = ScreenToWorld(New SKPoint(e.X, e.Y), Offset, Zoom)
         ' Only the left button continues.
         If e.Button <> MouseButtons.Left Then Return
@@ -308,6 +307,7 @@ Partial Public Class MainControl
                 tbVisual.IsSelected = False
                 Dim editedTable = FrmAddEditTable.ShowForm(Me, tbVisual.Table)
                 If editedTable IsNot Nothing Then
+                    SaveUndoState(_project)
                     ' Model and visual are both pointed at the edited table. The layout is
                     ' recalculated because columns may have changed.
                     _project.ReplaceTable(tbVisual.Table, editedTable)
@@ -369,7 +369,9 @@ Partial Public Class MainControl
                         End If
                     Next
                     ' Resets the label to its default place on the path.
+                    SaveUndoState(_project)
                     rel.LabelOffset = New SKPoint(0, 0)
+                    _project.IsDirty = True
                     InvalidateAllPanels(_skControl, _miniMapControl)
                     Return
                 End If
@@ -378,6 +380,7 @@ Partial Public Class MainControl
         ' add waypoint
         For Each rel In _project.Relations
             If HitTestRelation(rel, worldPos, Tables) Then
+                SaveUndoState(_project)
                 ' A path has Waypoints.Count + 2 points, so segment i runs from point i to point i
                 ' + 1 and valid segments are 0..Waypoints.Count. With no segment found (-1), the
                 ' last segment, ending at the target table, is used.

@@ -300,6 +300,7 @@ Partial Public Class MainControl
         ' at the clicked world point.
         Dim t = FrmAddEditTable.ShowForm(Me, Nothing)
         If t Is Nothing Then Exit Sub
+        SaveUndoState(_project)
 
         t.PositionX = worldPos.X
         t.PositionY = worldPos.Y
