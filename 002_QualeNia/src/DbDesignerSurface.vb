@@ -79,6 +79,9 @@ Public Class DbDesignerSurface
                                    End Sub
         Next
 
+        ' The menu is built anew for each call, so each one is disposed once it has closed and its
+        ' click has run.
+        AddHandler menu.Closed, Sub() BeginInvoke(New Action(AddressOf menu.Dispose))
         menu.Show(Me, screenPoint)
     End Sub
 
