@@ -57,4 +57,13 @@ Public Class ViewerTests
         Assert.Throws(Of InvalidDataException)(Sub() DbProjectIO.OpenProject(missing))
     End Sub
 
+    <Fact>
+    Public Sub OpenProject_ReadsColorWrittenAsUnsignedArgbNumber()
+        Dim saved = SavedProject()
+        Dim json = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(saved))
+        json("Zones")(0)("Color") = &HFFFF4500UI
+        File.WriteAllText(saved, json.ToString())
+        Assert.Equal(SkiaSharp.SKColors.OrangeRed, DbProjectIO.OpenProject(saved).Zones(0).Color)
+    End Sub
+
 End Class

@@ -47,10 +47,11 @@ Public Class SKColorConverter
             Return New SKColor(r, g, b, a)
 
         ElseIf reader.TokenType = JsonToken.Integer Then
-            ' Handle reading from a 32-bit integer
-            Dim argb As Integer = CInt(reader.Value)
-            ' Shifting a signed Integer copies the sign bit, so each byte is masked with &HFF;
-            ' e.g. &H80FF0000 gives A=128, R=255, G=0, B=0.
+            ' Handle reading from a 32-bit integer, signed or unsigned (the reader gives a Long, and
+            ' an opaque color as an unsigned number does not fit an Integer)
+            Dim argb As Long = CLng(reader.Value)
+            ' Shifting a negative (signed) value copies the sign bit, so each byte is masked with
+            ' &HFF; e.g. &H80FF0000 gives A=128, R=255, G=0, B=0.
             Dim a As Byte = CByte((argb >> 24) And &HFF)
             Dim r As Byte = CByte((argb >> 16) And &HFF)
             Dim g As Byte = CByte((argb >> 8) And &HFF)
