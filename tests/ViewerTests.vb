@@ -50,6 +50,22 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
+    Public Sub ClickOnFlowNode_StartsDragAndKeepsTableSelection()
+        Using ctl As New MainControl()
+            ctl.OpenProject(SavedProject())
+            Dim container As New FlowContainer With {.X = 100, .Y = 580, .Width = 300, .Height = 200}
+            container.Graphs.Add(New FlowGraph With {.Nodes = New List(Of FlowNode) From {New FlowNode With {.X = 120, .Y = 620}}})
+            ctl._project.FlowContainers.Add(container)
+            For Each press In {("Canvas_MouseDown", 110, 105), ("Canvas_MouseUp", 110, 105), ("Canvas_MouseDown", 190, 650)}
+                Invoke(ctl, press.Item1, Nothing, New Windows.Forms.MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, press.Item2, press.Item3, 0))
+            Next
+            Assert.True(Field(Of List(Of DbTableVisual))(ctl, "Tables").Single(Function(t) t.Table.Name = "customer").IsSelected)
+            Assert.False(Field(Of Boolean)(ctl, "IsSelecting"))
+            Assert.True(Field(Of Boolean)(ctl, "IsDraggingSelection"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OpenProject_RejectsMissingAndNullFiles()
         Dim missing = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".viktrdb")
         Assert.Throws(Of FileNotFoundException)(Sub() DbProjectIO.OpenProject(missing))

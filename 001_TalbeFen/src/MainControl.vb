@@ -671,7 +671,13 @@ Public Class MainControl
 
                 '  1. Detect table header hit and initiating  dragging these table H-A-S-H 1
                 Dim hitTableDrag As Boolean = False
-                Dim clickedOnAnything As Boolean = False
+                ' A flow node hit above starts a drag of the selection and counts as a handled
+                ' click, so the selection is kept and no rubber band starts.
+                Dim clickedOnAnything As Boolean = node IsNot Nothing
+                If clickedOnAnything Then
+                    DragStartWorld = worldPos
+                    IsDraggingSelection = True
+                End If
 
                 '  Check if click hits a table header
                 For i As Integer = Tables.Count - 1 To 0 Step -1
@@ -730,8 +736,8 @@ Public Class MainControl
                 Next
 
 
-                ' A table header hit takes the Else branch and exits, skipping relation and
-                ' container tests. The timer's repaint still shows the new selection.
+                ' A table header or flow node hit takes the Else branch and exits, skipping relation
+                ' and container tests. The timer's repaint still shows the new selection.
                 If Not hitTableDrag AndAlso Not clickedOnAnything Then
                     ClearSelection(DraggingTables, DragOffsets, Tables)
 
@@ -914,6 +920,13 @@ Public Class MainControl
         Dim worldPos = ScreenToWorld(pointerOnScreen, Offset, Zoom)
 
         Select Case e.Button
+            Case MouseButtons.Left
+                ' Releasing the left button ends the drag, label drag or rubber band of the press.
+                ResetInteractionState()
+                DraggingContainer = Nothing
+                For Each r In _project.Relations
+                    r.IsLabelDragging = False
+                Next
             Case MouseButtons.Middle
                 ' Releasing the middle button ends panning and restores the cursor.
                 IsPanning = False
