@@ -1014,10 +1014,7 @@ Public Module SubsAndFunctions
     End Function
 
     Public Function HitTestFlowNode(n As FlowNode, world As SKPoint, fontMenu As SKFont) As Boolean
-        ' Side effect: the node's stored size is recomputed with UpdateFlowNodeLayout's formula.
-        ' That formula differs from the drawing one for Decision and StartEnd nodes, so the size
-        ' kept is from whichever ran last.
-        UpdateFlowNodeLayout(n, fontMenu)
+        ' The size is the one DrawFlowNodes stored, so the hit area is the drawn node's box.
         Dim r As New SKRect(n.X, n.Y, n.X + n.Width, n.Y + n.Height)
         Return r.Contains(world)
     End Function
@@ -1031,8 +1028,14 @@ Public Module SubsAndFunctions
         Dim p1 = GetFlowNodeAnchor(fromNode, c.FromAnchor)
         Dim p2 = GetFlowNodeAnchor(toNode, c.ToAnchor)
 
-        ' Orthogonal path
-        Dim path = BuildOrthogonalPath(p1, c.FromAnchor, p2, c.ToAnchor, _project)
+        ' The path as DrawFlowConnections draws it: stubs to the offset points, with the
+        ' orthogonal path between them
+        Dim o1 = ApplyAnchorOffset(p1, c.FromAnchor)
+        Dim o2 = ApplyAnchorOffset(p2, c.ToAnchor)
+        Dim path As New SKPath()
+        path.MoveTo(p1) : path.LineTo(o1)
+        path.AddPath(BuildOrthogonalPath(o1, c.FromAnchor, o2, c.ToAnchor, _project))
+        path.LineTo(o2) : path.LineTo(p2)
 
 
         ' Create hit area path with stroke width

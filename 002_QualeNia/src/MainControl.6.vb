@@ -193,9 +193,7 @@ Partial Public Class MainControl
             For Each fg In _project.FlowContainers
                 For Each g In fg.Graphs
                     For Each n In g.Nodes
-                        ' The layout is refreshed first so Width and Height are current before the
-                        ' hit test.
-                        UpdateFlowNodeLayout(n, FontMenu)
+                        ' Width and Height are the ones DrawFlowNodes stored, so the drawn box counts.
                         Dim nodeRect As New SKRect(n.X, n.Y, n.X + n.Width, n.Y + n.Height)
                         ' IsSelected is overwritten for every item, so anything outside the
                         ' rectangle is deselected. The rubber band replaces the selection rather

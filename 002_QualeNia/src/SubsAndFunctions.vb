@@ -2364,9 +2364,8 @@ Public Module SubsAndFunctions
         Return rel.LabelRect.Contains(world)
     End Function
     Public Function HitTestFlowNode(n As FlowNode, world As SKPoint, FontMenu As SKFont) As Boolean
-        ' Width and Height are refreshed from the title here before the test, so the result
-        ' follows UpdateFlowNodeLayout's sizing.
-        UpdateFlowNodeLayout(n, FontMenu)
+        ' Width and Height are the ones DrawFlowNodes stored, so the hit area is the drawn node's
+        ' box.
         Dim rect As New SKRect(n.X, n.Y, n.X + n.Width, n.Y + n.Height)
         Return rect.Contains(world)
     End Function
@@ -2380,8 +2379,14 @@ Public Module SubsAndFunctions
         Dim fromPoint = GetFlowNodeAnchor(fromNode, c.FromAnchor)
         Dim toPoint = GetFlowNodeAnchor(toNode, c.ToAnchor)
 
-        ' 3) Build orthogonal path koristeći isti sistem kao crtanje
-        Dim orthPath = BuildOrthogonalPath(fromPoint, c.FromAnchor, toPoint, c.ToAnchor, _project)
+        ' 3) Build the path as DrawFlowConnections draws it: stubs to the offset points, with the
+        '    orthogonal route between them
+        Dim startOffset = ApplyAnchorOffset(fromPoint, c.FromAnchor)
+        Dim endOffset = ApplyAnchorOffset(toPoint, c.ToAnchor)
+        Dim orthPath As New SKPath()
+        orthPath.MoveTo(fromPoint) : orthPath.LineTo(startOffset)
+        orthPath.AddPath(BuildOrthogonalPath(startOffset, c.FromAnchor, endOffset, c.ToAnchor, _project))
+        orthPath.LineTo(endOffset) : orthPath.LineTo(toPoint)
 
         ' 4) Kreiraj "stroke" path za hit test
         Using paint As New SKPaint With {
