@@ -249,16 +249,16 @@ Public Class DbTableVisual
             ' drawn and keeps its last value otherwise.
             CommentPopupRect = New SKRect(popupX, popupY, popupX + totalWidth, popupY + totalHeight)
 
-            ' V? n?n
-            Using bgPaint As New SKPaint With {.Color = New SKColor(255, 248, 176), .IsAntialias = True}
-                canvas.DrawRoundRect(CommentPopupRect, 6, 6, bgPaint)
-            End Using
-
             ' V? bóng
             Dim shadowRect = CommentPopupRect
             shadowRect.Offset(2, 2)
             Using shadowPaint As New SKPaint With {.Color = New SKColor(0, 0, 0, 40), .IsAntialias = True}
                 canvas.DrawRoundRect(shadowRect, 6, 6, shadowPaint)
+            End Using
+
+            ' V? n?n
+            Using bgPaint As New SKPaint With {.Color = New SKColor(255, 248, 176), .IsAntialias = True}
+                canvas.DrawRoundRect(CommentPopupRect, 6, 6, bgPaint)
             End Using
 
             ' V? vi?n
@@ -275,6 +275,7 @@ Public Class DbTableVisual
                     y += lineHeight
                 Next
             End Using
+            fontPopup.Dispose()
 
 
         End If

@@ -28,6 +28,7 @@ Public Class FrmMsgBox
         Select Case ButtonMode
             Case msgButtonMode.msgOkCancel
                 CmdNo.Visible = False
+                CmdYes.Text = "OK"
             Case msgButtonMode.msgYesNo
                 CmdNo.Visible = False
                 CmdYes.Text = "Yes"

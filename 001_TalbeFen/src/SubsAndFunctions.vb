@@ -796,22 +796,20 @@ Public Module SubsAndFunctions
     End Function
 
     ''' <summary>
-    ''' Each pass runs over all relations before the next starts. Labels from the third pass
-    ''' therefore sit above every line, and lines from the second pass sit above the waypoint
-    ''' handles from the first.
+    ''' Each pass runs over all relations before the next starts. Waypoint handles from the second
+    ''' pass therefore sit above every line, and labels from the third pass above both.
     ''' </summary>
     Public Sub DrawRelations(canvas As SKCanvas, _project As DbProject, _relationAnimClock As Stopwatch, RelationFlowOffset As Single, _arrowPath As SKPath, relationArrowPaint As SKPaint, tables As List(Of DbTableVisual), _measure As SKPathMeasure)
         If _project.Relations Is Nothing Then Exit Sub
 
-        ' --- First pass: draw relation lines and waypoint handles ---
+        ' --- First pass: draw relation lines and flow arrows ---
         For Each rel In _project.Relations
             DrawRelationLine(canvas, rel, _relationAnimClock, RelationFlowOffset, tables, _project, _measure, _arrowPath, relationArrowPaint)
-            DrawRelationWaypoints(canvas, rel)
         Next
 
-        ' --- Second pass: draw relation lines and flow arrows ---
+        ' --- Second pass: draw waypoint handles (on top of all lines) ---
         For Each rel In _project.Relations
-            DrawRelationLine(canvas, rel, _relationAnimClock, RelationFlowOffset, tables, _project, _measure, _arrowPath, relationArrowPaint)
+            DrawRelationWaypoints(canvas, rel)
         Next
 
         ' --- Third pass: draw relation labels (on top of all paths) ---
