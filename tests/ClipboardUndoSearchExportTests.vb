@@ -104,6 +104,7 @@ Public Class ClipboardUndoSearchExportTests
     Public Sub HtmlReport_HoldsEachTablesOptionsCommentColumnsAndIndexes()
         Dim html As String
         Using ctl = ControlWithShop()
+            ctl._project.Tables(0).Columns(1).Comments = "a < b & c"
             html = ctl._project.GenerateHtmlReport()
         End Using
         Dim nl = Environment.NewLine
@@ -111,6 +112,7 @@ Public Class ClipboardUndoSearchExportTests
         Assert.Contains("<b>Comment:</b> buyers of the shop", html)
         Assert.Contains("<td>email</td>" & nl & "<td>VARCHAR</td>" & nl & "<td>120</td>", html)
         Assert.Contains("<td>ux_email</td>" & nl & "<td>Unique</td>" & nl & "<td>email</td>", html)
+        Assert.Contains("<td>a &lt; b &amp; c</td>", html)
     End Sub
 
     <Fact>

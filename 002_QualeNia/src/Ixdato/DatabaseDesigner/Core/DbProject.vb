@@ -175,17 +175,18 @@ Public Class DbProject
         ' The timestamp uses the machine's local time.
         sb.AppendLine("<p>Generated: " & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & "</p>")
 
+        ' The model's text is HTML-encoded, so a comment such as "a < b & c" shows as written.
         For Each tbl In Me.Tables
 
             sb.AppendLine("<div class='table-block'>")
 
-            sb.AppendLine("<h2>Table: " & tbl.Name & "</h2>")
+            sb.AppendLine("<h2>Table: " & Net.WebUtility.HtmlEncode(tbl.Name) & "</h2>")
 
             sb.AppendLine("<p>")
-            sb.AppendLine("<b>Engine:</b> " & tbl.Settings.Engine & "<br>")
-            sb.AppendLine("<b>Charset:</b> " & tbl.Settings.Charset & "<br>")
-            sb.AppendLine("<b>Collation:</b> " & tbl.Settings.Collation & "<br>")
-            sb.AppendLine("<b>Comment:</b> " & tbl.Settings.Comment)
+            sb.AppendLine("<b>Engine:</b> " & Net.WebUtility.HtmlEncode(tbl.Settings.Engine) & "<br>")
+            sb.AppendLine("<b>Charset:</b> " & Net.WebUtility.HtmlEncode(tbl.Settings.Charset) & "<br>")
+            sb.AppendLine("<b>Collation:</b> " & Net.WebUtility.HtmlEncode(tbl.Settings.Collation) & "<br>")
+            sb.AppendLine("<b>Comment:</b> " & Net.WebUtility.HtmlEncode(tbl.Settings.Comment))
             sb.AppendLine("</p>")
 
             sb.AppendLine("<h3>Columns</h3>")
@@ -207,8 +208,8 @@ Public Class DbProject
 
                 sb.AppendLine("<tr>")
 
-                sb.AppendLine("<td>" & col.Name & "</td>")
-                sb.AppendLine("<td>" & col.DataType & "</td>")
+                sb.AppendLine("<td>" & Net.WebUtility.HtmlEncode(col.Name) & "</td>")
+                sb.AppendLine("<td>" & Net.WebUtility.HtmlEncode(col.DataType) & "</td>")
                 ' A length of zero or less leaves the cell blank. For example, 255 shows "255" and
                 ' 0 shows nothing.
                 sb.AppendLine("<td>" & If(col.Length > 0, col.Length.ToString(), "") & "</td>")
@@ -216,9 +217,9 @@ Public Class DbProject
                 sb.AppendLine("<td>" & If(col.NotNull, "NO", "YES") & "</td>")
                 sb.AppendLine("<td>" & If(col.IsPrimaryKey, "✔", "") & "</td>")
                 sb.AppendLine("<td>" & If(col.AutoIncrement, "✔", "") & "</td>")
-                sb.AppendLine("<td>" & col.DefaultValue & "</td>")
-                sb.AppendLine("<td>" & col.Flags & "</td>")
-                sb.AppendLine("<td>" & col.Comments & "</td>")
+                sb.AppendLine("<td>" & Net.WebUtility.HtmlEncode(col.DefaultValue) & "</td>")
+                sb.AppendLine("<td>" & Net.WebUtility.HtmlEncode(col.Flags) & "</td>")
+                sb.AppendLine("<td>" & Net.WebUtility.HtmlEncode(col.Comments) & "</td>")
 
                 sb.AppendLine("</tr>")
 
@@ -241,10 +242,10 @@ Public Class DbProject
                 For Each idx In tbl.Indexes
 
                     sb.AppendLine("<tr>")
-                    sb.AppendLine("<td>" & idx.Name & "</td>")
+                    sb.AppendLine("<td>" & Net.WebUtility.HtmlEncode(idx.Name) & "</td>")
                     sb.AppendLine("<td>" & idx.IndexType.ToString() & "</td>")
                     ' Column names are joined with a comma and a space, e.g. "id, name".
-                    sb.AppendLine("<td>" & String.Join(", ", idx.Columns) & "</td>")
+                    sb.AppendLine("<td>" & Net.WebUtility.HtmlEncode(String.Join(", ", idx.Columns)) & "</td>")
                     sb.AppendLine("</tr>")
 
                 Next
