@@ -222,6 +222,11 @@ Public Class TableEditorTests
         Dim fk = Assert.Single(t.GenerateForeignKeyDDL())
         Assert.Equal("ALTER TABLE `orders` ADD CONSTRAINT `fk_cust` FOREIGN KEY (`customer_id`) REFERENCES `customers` (`id`);",
                      String.Join(" ", fk.Split({vbCr, vbLf, " "}, StringSplitOptions.RemoveEmptyEntries)))
+        ' The whole project's DDL holds the ALTER statements only when asked for them.
+        Dim project As New DbProject()
+        project.Tables.Add(t)
+        Assert.EndsWith(ddl & Environment.NewLine & Environment.NewLine & fk & Environment.NewLine, project.GenerateDatabaseDDL(True))
+        Assert.DoesNotContain("ALTER TABLE", project.GenerateDatabaseDDL(False))
 
         ' Show DDL for one table: the Include FK's toggle appears and adds or drops the ALTER statements.
         Using frm As New FrmDDLTableShow()

@@ -654,7 +654,7 @@ Partial Public Class MainControl
 
         Try
             ' 1. DDL für alle Tabellen
-            Dim ddl As String = _project.GenerateDatabaseDDL(True)
+            Dim ddl As String = _project.GenerateDatabaseDDL(False)
 
             ' 2. Foreign Keys anhängen
             For Each t In _project.Tables

@@ -134,7 +134,8 @@ Public Class DbProject
 
     ''' <summary>
     ''' Emits each table's DDL in the order of Tables, with a blank line after each one. An empty
-    ''' project yields only the header.
+    ''' project yields only the header. With includeForeignKeys, every table's foreign keys follow
+    ''' as ALTER statements after all the tables, so the referenced tables already exist.
     ''' </summary>
     Public Function GenerateDatabaseDDL(includeForeignKeys As Boolean) As String
         Dim sb As New StringBuilder()
@@ -148,6 +149,14 @@ Public Class DbProject
             sb.AppendLine(tbl.GenerateDDL())
             sb.AppendLine()
         Next
+
+        If includeForeignKeys Then
+            For Each tbl In Me.Tables
+                For Each fkDdl In tbl.GenerateForeignKeyDDL()
+                    sb.AppendLine(fkDdl)
+                Next
+            Next
+        End If
 
         Return sb.ToString()
     End Function
