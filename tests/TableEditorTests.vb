@@ -62,6 +62,11 @@ Public Class TableEditorTests
             Next
             Dim lv = frm.LvColumns
             EditCell(lv, frm.TxtColumnsCellEditor, 1, 1, "email")
+            ' Auto-increment ticked, then a type that forbids it: the cell shows the cleared flag.
+            ViewerTests.Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(1), 5))
+            EditCell(lv, frm.CbColumnCellEditor, 1, 2, "DECIMAL")
+            Assert.Equal("❌", lv.Items(1).SubItems(5).Text)
+            EditCell(lv, frm.CbColumnCellEditor, 1, 2, "INT")
             EditCell(lv, frm.CbColumnCellEditor, 2, 2, "varchar")
             Assert.Equal(150, t.Columns(2).Length)
             EditCell(lv, frm.TxtColumnsCellEditor, 2, 3, "200")

@@ -378,17 +378,19 @@ Partial Public Class FrmAddEditTable
 
             Case 2 ' DataType
                 col.DataType = e.DisplayText
-                ' The rules can clear or reset the length, flags and default, so those cells are
-                ' refreshed from the column rather than from the typed text.
+                ' The rules can clear or reset the length, auto-increment, flags and default, so
+                ' those cells are refreshed from the column rather than from the typed text.
                 ApplyDataTypeRules(it)
                 it.SubItems(2).Text = col.DataType
                 it.SubItems(3).Text = If(col.Length > 0, col.Length.ToString(), "")
+                it.SubItems(5).Text = If(col.AutoIncrement, "✔", "❌")
                 it.SubItems(7).Text = col.Flags
                 it.SubItems(8).Text = col.DefaultValue
 
             Case 3 ' Length
-                ' Text that is not numeric is discarded, and the column keeps its previous length.
-                If IsNumeric(e.DisplayText) Then
+                ' Text that is not numeric, or a number beyond the Integer range, is discarded, and
+                ' the column keeps its previous length.
+                If IsNumeric(e.DisplayText) AndAlso Math.Abs(CDbl(e.DisplayText)) <= Integer.MaxValue Then
                     col.Length = CInt(e.DisplayText)
                     it.SubItems(3).Text = col.Length.ToString()
                 End If
