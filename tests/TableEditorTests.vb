@@ -243,6 +243,9 @@ Public Class TableEditorTests
             Assert.Equal(ddl & Environment.NewLine & fk, frm.MySQL_DDL.Text)
             frm.CheckBox1.Checked = False
             Assert.Equal(ddl, frm.MySQL_DDL.Text)
+            ' Copy with the text cleared copies nothing instead of throwing.
+            frm.MySQL_DDL.Text = ""
+            ViewerTests.Invoke(frm, "Button2_Click", Nothing, EventArgs.Empty)
         End Using
     End Sub
 

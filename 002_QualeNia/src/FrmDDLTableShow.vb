@@ -37,8 +37,8 @@ Public Class FrmDDLTableShow
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        ' Clipboard.SetText throws when given empty text.
-        Clipboard.SetText(MySQL_DDL.Text)
+        ' Clipboard.SetText throws when given empty text, so an empty DDL copies nothing.
+        If Not String.IsNullOrEmpty(MySQL_DDL.Text) Then Clipboard.SetText(MySQL_DDL.Text)
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
