@@ -143,20 +143,25 @@ Public Class TableEditorTests
             "  `code` varchar(40) NOT NULL DEFAULT 'none'," & vbCrLf &
             "  `total` decimal(10,2) DEFAULT 0," & vbCrLf &
             "  kind ENUM('a','b')," & vbCrLf &
+            "  key_name varchar(20)," & vbCrLf &
+            "  index_no int," & vbCrLf &
             "  PRIMARY KEY (`id`)," & vbCrLf &
             "  UNIQUE KEY `uk_code` (`code`)," & vbCrLf &
             "  KEY `ix_total` (`total`, `code`)," & vbCrLf &
+            "  INDEX ix_kind (kind)," & vbCrLf &
+            "  INDEX ix_no (index_no)," & vbCrLf &
+            "  FULLTEXT KEY `ft_name` (`key_name`)," & vbCrLf &
             "  CONSTRAINT `fk_x` FOREIGN KEY (`id`) REFERENCES `other` (`id`)" & vbCrLf &
             ") ENGINE=InnoDB DEFAULT CHARSET=utf8mb4 COLLATE=utf8mb4_unicode_ci;")
         ViewerTests.Invoke(dlg, "Button1_Click", Nothing, EventArgs.Empty)
         Dim t = ViewerTests.Field(Of DbTable)(dlg, "_answer")
         Assert.Equal("orders", t.Name)
-        Assert.Equal({"id", "code", "total", "kind"}, t.Columns.Select(Function(c) c.Name))
-        Assert.Equal({"INT", "VARCHAR", "DECIMAL(10,2)", "ENUM('a','b')"}, t.Columns.Select(Function(c) c.DataType))
-        Assert.Equal({11, 40, 0, 0}, t.Columns.Select(Function(c) c.Length))
+        Assert.Equal({"id", "code", "total", "kind", "key_name", "index_no"}, t.Columns.Select(Function(c) c.Name))
+        Assert.Equal({"INT", "VARCHAR", "DECIMAL(10,2)", "ENUM('a','b')", "VARCHAR", "INT"}, t.Columns.Select(Function(c) c.DataType))
+        Assert.Equal({11, 40, 0, 0, 20, 0}, t.Columns.Select(Function(c) c.Length))
         Assert.True(t.Columns(0).IsPrimaryKey AndAlso t.Columns(0).AutoIncrement AndAlso t.Columns(1).NotNull)
         Assert.Equal("'none'", t.Columns(1).DefaultValue)
-        Assert.Equal({"uk_code:Unique:code", "ix_total:Index:total,code"},
+        Assert.Equal({"uk_code:Unique:code", "ix_total:Index:total,code", "ix_kind:Index:kind", "ix_no:Index:index_no", "ft_name:FullText:key_name"},
                      t.Indexes.Select(Function(i) $"{i.Name}:{i.IndexType}:{String.Join(",", i.Columns)}"))
         Assert.Equal({"InnoDB", "utf8mb4", "utf8mb4_unicode_ci"}, {t.Settings.Engine, t.Settings.Charset, t.Settings.Collation})
         Assert.Equal("users", dlg.ParseCreateTable("create table if not exists users (id int)").Name)
@@ -172,6 +177,7 @@ Public Class TableEditorTests
         Assert.Contains("`code` varchar(40) NOT NULL DEFAULT 'none'", created)
         Assert.Contains("`total` decimal(10,2) DEFAULT 0.00", created)
         Assert.Contains("`kind` enum('a','b') DEFAULT NULL", created)
+        Assert.Contains("FULLTEXT KEY `ft_name` (`key_name`)", created)
     End Sub
 
     ''' <summary>Runs the table's DDL in a fresh database and gives the server's SHOW CREATE TABLE.</summary>

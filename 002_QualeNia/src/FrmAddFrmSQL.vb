@@ -122,12 +122,18 @@ Public Class FrmAddFrmSQL
 
         ' 1) Mēģinām atrast "KEY X (col1, col2)"
         Dim upper = line.ToUpperInvariant()
-        ' "KEY " must be followed by a space, so "UNIQUE (a)" and "UNIQUE INDEX u (a)" fall back
-        ' to the default name.
+        ' "KEY " or "INDEX " must be followed by a space, so "UNIQUE (a)" falls back to the
+        ' default name; the name follows whichever of the two comes first.
         Dim keyIndex = upper.IndexOf("KEY ")
+        Dim keyLength = 4
+        Dim indexPos = upper.IndexOf("INDEX ")
+        If indexPos <> -1 AndAlso (keyIndex = -1 OrElse indexPos < keyIndex) Then
+            keyIndex = indexPos
+            keyLength = 6
+        End If
         If keyIndex <> -1 Then
             ' Aiz KEY seko iespējams indeksa nosaukums
-            Dim afterKey = line.Substring(keyIndex + 4).Trim()
+            Dim afterKey = line.Substring(keyIndex + keyLength).Trim()
             If afterKey.StartsWith("`") Then
                 ' Nem izņemot escape rakstzīmes ``
                 Dim idx2 = afterKey.IndexOf("`"c, 1)
@@ -191,18 +197,25 @@ Public Class FrmAddFrmSQL
         For Each item In colDefs
             Dim rawLine = item.Trim()
             Dim upper = rawLine.ToUpperInvariant()
+            ' The first word, up to a space, tab, "(" or backtick, is matched whole, so a column
+            ' named key_name or index_no stays a column.
+            Dim firstWord = upper.Split(" "c, ControlChars.Tab, "("c, "`"c)(0)
 
-            ' Prefix order decides the kind of each item. CONSTRAINT and FOREIGN KEY items are
-            ' dropped, and anything unrecognised is read as a column.
+            ' Prefix order decides the kind of each item. CONSTRAINT, CHECK and FOREIGN KEY items
+            ' are dropped, and anything unrecognised is read as a column.
             If upper.StartsWith("PRIMARY KEY") Then
                 ' Marks only columns already added, so a PRIMARY KEY item placed before its column
                 ' definitions marks nothing.
                 ParsePrimaryKey(rawLine, table)
-            ElseIf upper.StartsWith("UNIQUE") Then
+            ElseIf firstWord = "UNIQUE" Then
                 ParseUniqueIndex(rawLine, table)
-            ElseIf upper.StartsWith("KEY") OrElse upper.StartsWith("INDEX") Then
+            ElseIf firstWord = "KEY" OrElse firstWord = "INDEX" Then
                 ParseIndex(rawLine, table)
-            ElseIf upper.StartsWith("CONSTRAINT") Then
+            ElseIf firstWord = "FULLTEXT" Then
+                ParseIndex(rawLine, table, QualeNia.Ixdato.DatabaseDesigner.Core.IndexType.FullText)
+            ElseIf firstWord = "SPATIAL" Then
+                ParseIndex(rawLine, table, QualeNia.Ixdato.DatabaseDesigner.Core.IndexType.Spatial)
+            ElseIf firstWord = "CONSTRAINT" OrElse firstWord = "CHECK" Then
             ElseIf upper.StartsWith("FOREIGN KEY") Then
             Else
                 ParseColumn(rawLine, table)
@@ -328,19 +341,26 @@ Public Class FrmAddFrmSQL
             Next
         Next
     End Sub
-    Private Sub ParseIndex(line As String, table As DbTable)
+    Private Sub ParseIndex(line As String, table As DbTable, Optional kind As QualeNia.Ixdato.DatabaseDesigner.Core.IndexType = QualeNia.Ixdato.DatabaseDesigner.Core.IndexType.Index)
 
         If table Is Nothing Then Exit Sub
         If String.IsNullOrWhiteSpace(line) Then Exit Sub
 
         Dim index As New DbIndex() With {
-            .IndexType = QualeNia.Ixdato.DatabaseDesigner.Core.IndexType.Index
+            .IndexType = kind
         }
 
         Dim upper = line.ToUpperInvariant()
         Dim keyPos = upper.IndexOf("KEY ")
+        Dim keyLength = 4
+        ' The name follows whichever keyword comes first, KEY or INDEX.
+        Dim indexPos = upper.IndexOf("INDEX ")
+        If indexPos <> -1 AndAlso (keyPos = -1 OrElse indexPos < keyPos) Then
+            keyPos = indexPos
+            keyLength = 6
+        End If
         If keyPos <> -1 Then
-            Dim afterKey = line.Substring(keyPos + 4).Trim()
+            Dim afterKey = line.Substring(keyPos + keyLength).Trim()
             If afterKey.StartsWith("`") Then
                 Dim i = afterKey.IndexOf("`"c, 1)
                 If i > 0 Then index.Name = afterKey.Substring(1, i - 1).Trim()
