@@ -227,7 +227,7 @@ Partial Public Class FrmAddEditTable
         If upper = "TRUE" OrElse upper = "FALSE" Then Return v
 
         ' Otherwise treat as string literal
-        Return "'" & v.Replace("'", "''") & "'"
+        Return "'" & v.Replace("\", "\\").Replace("'", "''") & "'"
 
     End Function
 

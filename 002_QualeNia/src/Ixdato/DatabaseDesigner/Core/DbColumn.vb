@@ -68,8 +68,9 @@ Public Class DbColumn
             sb.Append(" " & Flags)
         End If
         If Not String.IsNullOrWhiteSpace(Comments) Then
-            ' Single quotes are doubled so the comment stays one SQL string literal.
-            sb.Append(" COMMENT '" & Comments.Replace("'", "''") & "'")
+            ' Backslashes and single quotes are doubled so the comment stays one SQL string
+            ' literal, as written.
+            sb.Append(" COMMENT '" & Comments.Replace("\", "\\").Replace("'", "''") & "'")
         End If
 
         Return sb.ToString()

@@ -195,8 +195,9 @@ Namespace Ixdato.DatabaseDesigner.Core
                     sb.Append(" AUTO_INCREMENT=" & Settings.AutoIncrement)
                 End If
                 If Not String.IsNullOrWhiteSpace(Settings.Comment) Then
-                    ' Single quotes are doubled. For example, it's becomes COMMENT='it''s'.
-                    sb.Append(" COMMENT='" & Settings.Comment.Replace("'", "''") & "'")
+                    ' Backslashes and single quotes are doubled. For example, it's becomes
+                    ' COMMENT='it''s' and C:\data becomes COMMENT='C:\\data'.
+                    sb.Append(" COMMENT='" & Settings.Comment.Replace("\", "\\").Replace("'", "''") & "'")
                 End If
             End If
 
