@@ -62,6 +62,11 @@ Public Class TableEditorTests
             Next
             Dim lv = frm.LvColumns
             EditCell(lv, frm.TxtColumnsCellEditor, 1, 1, "email")
+            ' Auto-increment ticked, then a type that forbids it: the cell shows the cleared flag.
+            ViewerTests.Invoke(frm, "LvColumns_SubItemClicked", lv, New SubItemEventArgs(lv.Items(1), 5))
+            EditCell(lv, frm.CbColumnCellEditor, 1, 2, "DECIMAL")
+            Assert.Equal("❌", lv.Items(1).SubItems(5).Text)
+            EditCell(lv, frm.CbColumnCellEditor, 1, 2, "INT")
             EditCell(lv, frm.CbColumnCellEditor, 2, 2, "varchar")
             Assert.Equal(150, t.Columns(2).Length)
             EditCell(lv, frm.TxtColumnsCellEditor, 2, 3, "200")
@@ -138,20 +143,25 @@ Public Class TableEditorTests
             "  `code` varchar(40) NOT NULL DEFAULT 'none'," & vbCrLf &
             "  `total` decimal(10,2) DEFAULT 0," & vbCrLf &
             "  kind ENUM('a','b')," & vbCrLf &
+            "  key_name varchar(20)," & vbCrLf &
+            "  index_no int," & vbCrLf &
             "  PRIMARY KEY (`id`)," & vbCrLf &
             "  UNIQUE KEY `uk_code` (`code`)," & vbCrLf &
             "  KEY `ix_total` (`total`, `code`)," & vbCrLf &
+            "  INDEX ix_kind (kind)," & vbCrLf &
+            "  INDEX ix_no (index_no)," & vbCrLf &
+            "  FULLTEXT KEY `ft_name` (`key_name`)," & vbCrLf &
             "  CONSTRAINT `fk_x` FOREIGN KEY (`id`) REFERENCES `other` (`id`)" & vbCrLf &
             ") ENGINE=InnoDB DEFAULT CHARSET=utf8mb4 COLLATE=utf8mb4_unicode_ci;")
         ViewerTests.Invoke(dlg, "Button1_Click", Nothing, EventArgs.Empty)
         Dim t = ViewerTests.Field(Of DbTable)(dlg, "_answer")
         Assert.Equal("orders", t.Name)
-        Assert.Equal({"id", "code", "total", "kind"}, t.Columns.Select(Function(c) c.Name))
-        Assert.Equal({"INT", "VARCHAR", "DECIMAL(10,2)", "ENUM('a','b')"}, t.Columns.Select(Function(c) c.DataType))
-        Assert.Equal({11, 40, 0, 0}, t.Columns.Select(Function(c) c.Length))
+        Assert.Equal({"id", "code", "total", "kind", "key_name", "index_no"}, t.Columns.Select(Function(c) c.Name))
+        Assert.Equal({"INT", "VARCHAR", "DECIMAL(10,2)", "ENUM('a','b')", "VARCHAR", "INT"}, t.Columns.Select(Function(c) c.DataType))
+        Assert.Equal({11, 40, 0, 0, 20, 0}, t.Columns.Select(Function(c) c.Length))
         Assert.True(t.Columns(0).IsPrimaryKey AndAlso t.Columns(0).AutoIncrement AndAlso t.Columns(1).NotNull)
         Assert.Equal("'none'", t.Columns(1).DefaultValue)
-        Assert.Equal({"uk_code:Unique:code", "ix_total:Index:total,code"},
+        Assert.Equal({"uk_code:Unique:code", "ix_total:Index:total,code", "ix_kind:Index:kind", "ix_no:Index:index_no", "ft_name:FullText:key_name"},
                      t.Indexes.Select(Function(i) $"{i.Name}:{i.IndexType}:{String.Join(",", i.Columns)}"))
         Assert.Equal({"InnoDB", "utf8mb4", "utf8mb4_unicode_ci"}, {t.Settings.Engine, t.Settings.Charset, t.Settings.Collation})
         Assert.Equal("users", dlg.ParseCreateTable("create table if not exists users (id int)").Name)
@@ -167,6 +177,7 @@ Public Class TableEditorTests
         Assert.Contains("`code` varchar(40) NOT NULL DEFAULT 'none'", created)
         Assert.Contains("`total` decimal(10,2) DEFAULT 0.00", created)
         Assert.Contains("`kind` enum('a','b') DEFAULT NULL", created)
+        Assert.Contains("FULLTEXT KEY `ft_name` (`key_name`)", created)
     End Sub
 
     ''' <summary>Runs the table's DDL in a fresh database and gives the server's SHOW CREATE TABLE.</summary>
@@ -222,6 +233,11 @@ Public Class TableEditorTests
         Dim fk = Assert.Single(t.GenerateForeignKeyDDL())
         Assert.Equal("ALTER TABLE `orders` ADD CONSTRAINT `fk_cust` FOREIGN KEY (`customer_id`) REFERENCES `customers` (`id`);",
                      String.Join(" ", fk.Split({vbCr, vbLf, " "}, StringSplitOptions.RemoveEmptyEntries)))
+        ' The whole project's DDL holds the ALTER statements only when asked for them.
+        Dim project As New DbProject()
+        project.Tables.Add(t)
+        Assert.EndsWith(ddl & Environment.NewLine & Environment.NewLine & fk & Environment.NewLine, project.GenerateDatabaseDDL(True))
+        Assert.DoesNotContain("ALTER TABLE", project.GenerateDatabaseDDL(False))
 
         ' Show DDL for one table: the Include FK's toggle appears and adds or drops the ALTER statements.
         Using frm As New FrmDDLTableShow()
@@ -233,6 +249,9 @@ Public Class TableEditorTests
             Assert.Equal(ddl & Environment.NewLine & fk, frm.MySQL_DDL.Text)
             frm.CheckBox1.Checked = False
             Assert.Equal(ddl, frm.MySQL_DDL.Text)
+            ' Copy with the text cleared copies nothing instead of throwing.
+            frm.MySQL_DDL.Text = ""
+            ViewerTests.Invoke(frm, "Button2_Click", Nothing, EventArgs.Empty)
         End Using
     End Sub
 
