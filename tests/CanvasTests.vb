@@ -277,6 +277,8 @@ Public Class CanvasTests
             Dim zones = ViewerTests.Field(Of ListView)(ctl, "_LstZoneList")
             zones.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "Billing").Selected = True
             Dim shown As String = Nothing
+            ' The reused dialog's picker redraws its SV square for the edited colour and releases the old one.
+            Dim oldSquare = ViewerTests.Field(Of Drawing.Bitmap)(dlg.HsvColorPicker1, "_svBitmap")
             DesignerFileTests.Answering(Sub() Run(ctl, "LstZoneList_DoubleClick", Nothing, EventArgs.Empty),
                 (dlg, Sub()
                           shown = dlg.TxtName.Text
@@ -284,6 +286,7 @@ Public Class CanvasTests
                           dlg.CmdOk.PerformClick()
                       End Sub))
             Assert.Equal("Billing", shown)
+            Assert.Throws(Of ArgumentException)(Function() oldSquare.Width)
             Assert.Equal({"Invoices", added.Id.ToString()}, {ctl._project.Zones(1).Name, ctl._project.Zones(1).Id.ToString()})
             Assert.Equal(2, ctl._project.Zones.Count)
         End Using

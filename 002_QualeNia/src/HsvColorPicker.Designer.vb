@@ -9,6 +9,10 @@ Partial Class HsvColorPicker
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then
+                _svBitmap?.Dispose()
+                _hueBitmap?.Dispose()
+            End If
         Finally
             MyBase.Dispose(disposing)
         End Try

@@ -98,6 +98,7 @@ Public Class HsvColorPicker
     Private Sub GenerateHueBitmap()
         ' A Bitmap cannot have zero height, so this is skipped until the control has height.
         If Height <= 0 Then Exit Sub
+        _hueBitmap?.Dispose()
         _hueBitmap = New Bitmap(HueBarWidth, Height)
         Using g = Graphics.FromImage(_hueBitmap)
             Dim rc As New Rectangle(0, 0, HueBarWidth, Height)
@@ -123,6 +124,7 @@ Public Class HsvColorPicker
         ' This width formula is repeated in OnPaint and UpdateFromMouse, and all three must match.
         Dim svWidth As Integer = Width - HueBarWidth - 6
         If svWidth <= 0 OrElse Height <= 0 Then Exit Sub
+        _svBitmap?.Dispose()
         _svBitmap = New Bitmap(svWidth, Height)
         Using g = Graphics.FromImage(_svBitmap)
             Dim cBase = ColorFromHSV(_Hue, 1.0, 1.0)
@@ -168,16 +170,19 @@ Public Class HsvColorPicker
     End Sub
 
     Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+        MyBase.OnMouseDown(e)
         ' Resetting here makes BeforeColorChanged fire once per press.
         _hasStartedDrag = False
         UpdateFromMouse(e)
     End Sub
 
     Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+        MyBase.OnMouseUp(e)
         _hasStartedDrag = False
     End Sub
 
     Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+        MyBase.OnMouseMove(e)
         If e.Button = MouseButtons.Left Then
             UpdateFromMouse(e)
         End If
