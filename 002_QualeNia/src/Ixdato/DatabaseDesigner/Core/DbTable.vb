@@ -108,6 +108,11 @@ Namespace Ixdato.DatabaseDesigner.Core
                 Me.Constraints.Add(cst.Clone())
             Next
 
+            Me.Relations.Clear()
+            For Each rel In src.Relations
+                Me.Relations.Add(rel.Clone())
+            Next
+
             Me.StandardInsert.Clear()
             For Each dic In src.StandardInsert
                 ' Each row is a new dictionary, so editing a cloned row leaves the source row
