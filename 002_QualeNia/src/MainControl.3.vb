@@ -370,6 +370,7 @@ Partial Public Class MainControl
                     Next
                     ' Resets the label to its default place on the path.
                     rel.LabelOffset = New SKPoint(0, 0)
+                    _project.IsDirty = True
                     InvalidateAllPanels(_skControl, _miniMapControl)
                     Return
                 End If
@@ -473,6 +474,7 @@ Partial Public Class MainControl
                           SaveUndoState(_project)
                           _project.ZoneAreas.Remove(_selectedZone)
                           _selectedZone = Nothing
+                          _project.IsDirty = True
                           InvalidateAllPanels(_skControl, _miniMapControl)
                       End Sub
         })

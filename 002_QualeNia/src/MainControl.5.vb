@@ -345,7 +345,8 @@ Partial Public Class MainControl
         ' --------------------------------------------------
         ' Hover detectie FlowConnection creatie
         ' --------------------------------------------------
-        Dim anchorHoverChanged As Boolean = False
+        ' An anchor hovered until now is cleared below, so that alone asks for a repaint.
+        Dim anchorHoverChanged As Boolean = _hoverFlowNode IsNot Nothing
         ' Hover is reset on each move. The first anchor within ZoneBoxSize (12 world units) wins,
         ' and all three loops then exit.
         _hoverFlowNode = Nothing
@@ -362,7 +363,7 @@ Partial Public Class MainControl
                             _hoverFlowNode = node
                             _hoverFlowAnchor = anchorTuple.Item1
                             ' This is set whenever an anchor is in range, not only when the
-                            ' hovered anchor changes. Moving off an anchor does not set it.
+                            ' hovered anchor changes.
                             anchorHoverChanged = True
                             Exit For
                         End If

@@ -69,7 +69,9 @@ Partial Public Class MainControl
                .PathEffect = SKPathEffect.CreateDash({ZoneBoxSize, 6}, 0)
             }
                 canvas.DrawPath(path, stroke)
+                stroke.PathEffect.Dispose()
             End Using
+            path.Dispose()
         End If
 
         ' Draw finalized zones

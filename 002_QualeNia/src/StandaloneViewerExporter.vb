@@ -250,6 +250,8 @@ Public Class StandaloneViewerExporter
                 End If
             Catch
                 ' ignore restricted processes
+            Finally
+                proc.Dispose()
             End Try
         Next
     End Sub
