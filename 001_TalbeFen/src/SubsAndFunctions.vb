@@ -255,7 +255,9 @@ Public Module SubsAndFunctions
 
                         ' Orthogonal path between offset points
                         Dim orthoPath As SKPath = BuildOrthogonalPath(o1, c.FromAnchor, o2, c.ToAnchor, _project)
-                        path.AddPath(orthoPath)
+                        ' Extend keeps stub and route one contour, which DrawDecisionLabel measures.
+                        path.AddPath(orthoPath, SKPathAddMode.Extend)
+                        orthoPath.Dispose()
 
                         path.LineTo(o2)
                         path.LineTo(p2)
@@ -263,6 +265,7 @@ Public Module SubsAndFunctions
                         ' Draw the path
                         canvas.DrawPath(path, arp)
                         DrawDecisionLabel(canvas, path, c)
+                        path.Dispose()
                         DrawStartCap(canvas, p1)
 
                         ' Draw arrowhead only at the target anchor
@@ -383,10 +386,10 @@ Public Module SubsAndFunctions
         Dim meas As New SKPathMeasure(path)
         Dim pos As SKPoint, tan As SKPoint
 
-        ' The constructor measures only the first contour, which is the p1→o1 stub. AddPath
-        ' started a new contour. Skia pins the distance to that contour's length, so 30 px
-        ' resolves to o1 when the stub is 20 px long.
+        ' The constructor measures the first contour, which runs from p1 through the whole route,
+        ' because DrawFlowConnections extends the p1→o1 stub with it.
         meas.GetPositionAndTangent(30, pos, tan) ' 30px along path
+        meas.Dispose()
 
         Using dp As New SKPaint With {.Color = SKColors.White, .IsAntialias = True},
               dfont As New SKFont(SKTypeface.Default, 12, 1, 0)
@@ -625,7 +628,8 @@ Public Module SubsAndFunctions
         Dim line3 As String = toTableName
 
         ' --- Font and metrics ---
-        Dim font As New SKFont(SKTypeface.FromFamilyName("Segoe UI", SKFontStyle.Bold), 14, 1, 0)
+        Dim typeface = SKTypeface.FromFamilyName("Segoe UI", SKFontStyle.Bold)
+        Dim font As New SKFont(typeface, 14, 1, 0)
         Dim bounds1 As SKRect
         font.MeasureText(line1, bounds1)
         Dim bounds2 As SKRect
@@ -679,6 +683,8 @@ Public Module SubsAndFunctions
             textY += padY + bounds3.Height
             canvas.DrawText(line3, rect.MidX - bounds3.Width / 2, textY, font, textPaint)
         End Using
+        font.Dispose()
+        typeface.Dispose()
     End Sub
 
     Public Sub DrawRelationCaps(canvas As SKCanvas, p1 As SKPoint, p2 As SKPoint, fromColor As SKColor, toColor As SKColor)

@@ -424,7 +424,9 @@ Public Module SubsAndFunctions
                         Dim midPath = BuildOrthogonalPath(startOffset, c.FromAnchor, endOffset, c.ToAnchor, _project)
                         ' BuildOrthogonalPath adds its own 20-unit step past startOffset, so the
                         ' route runs 40 units straight out from the node before it first bends.
-                        path.AddPath(midPath)
+                        ' Extend keeps stub and route one contour, which DrawDecisionLabel measures.
+                        path.AddPath(midPath, SKPathAddMode.Extend)
+                        midPath.Dispose()
 
                         path.LineTo(endOffset)
                         path.LineTo(toPoint)
@@ -439,6 +441,7 @@ Public Module SubsAndFunctions
                         ' Draw Yes/No label for Decision
                         ' -----------------------------
                         DrawDecisionLabel(canvas, path, c)
+                        path.Dispose()
 
                         ' -----------------------------
                         ' Start cap
@@ -598,6 +601,7 @@ Public Module SubsAndFunctions
         ' The label sits 30 units along the path and is then nudged 4 right and 4 up, off the
         ' line.
         measure.GetPositionAndTangent(30, pos, tan)
+        measure.Dispose()
 
         Using textPaint As New SKPaint With {
         .Color = SKColors.White,
@@ -1451,7 +1455,8 @@ Public Module SubsAndFunctions
         Dim line3 = toTableName
 
         ' font i paint
-        Dim font As New SKFont(SKTypeface.FromFamilyName("Segoe UI", SKFontStyle.Bold), 14, 1, 0)
+        Dim typeface = SKTypeface.FromFamilyName("Segoe UI", SKFontStyle.Bold)
+        Dim font As New SKFont(typeface, 14, 1, 0)
 
         ' merimo širine svakog reda
         Dim b1 As New SKRect()
@@ -1515,6 +1520,8 @@ Public Module SubsAndFunctions
             curY += paddingV + b3.Height
             canvas.DrawText(line3, rect.MidX - b3.Width / 2, curY, font, textPaint)
         End Using
+        font.Dispose()
+        typeface.Dispose()
     End Sub
 
     Public Sub DrawRelationCaps(canvas As SKCanvas, p1 As SKPoint, p2 As SKPoint,
@@ -2348,9 +2355,9 @@ Public Module SubsAndFunctions
                 Return True
             End If
             zx += ZoneBoxSize + ZoneBoxSpacing
-            ' The right 36 units of the note are kept for the scroll arrows, which
-            ' DrawZoneScrollArrows draws between Width−30 and Width−8.
-            If zx > note.X + note.Width - 36 Then
+            ' As in DrawNoteZones, the next box is taken only if it ends within Width−36 of the
+            ' first box's left edge; the rest is kept for the scroll arrows.
+            If zx + ZoneBoxSize > note.X + 8 + note.Width - 36 Then
                 ' prekid kad ne stane više u ekran
                 Exit For
             End If
@@ -2499,11 +2506,11 @@ Public Module SubsAndFunctions
 
         Using arrow = New SKPaint With {.Color = SKColors.Black, .IsAntialias = True}
             ' <
-            canvas.DrawLine(lx - 4, cy - 4, lx, cy, arrow)
-            canvas.DrawLine(lx - 4, cy + 4, lx, cy, arrow)
+            canvas.DrawLine(lx + 4, cy - 4, lx, cy, arrow)
+            canvas.DrawLine(lx + 4, cy + 4, lx, cy, arrow)
             ' >
-            canvas.DrawLine(rx + 4, cy - 4, rx, cy, arrow)
-            canvas.DrawLine(rx + 4, cy + 4, rx, cy, arrow)
+            canvas.DrawLine(rx - 4, cy - 4, rx, cy, arrow)
+            canvas.DrawLine(rx - 4, cy + 4, rx, cy, arrow)
         End Using
     End Sub
 
