@@ -476,6 +476,7 @@ Partial Public Class MainControl
                           SaveUndoState(_project)
                           _project.ZoneAreas.Remove(_selectedZone)
                           _selectedZone = Nothing
+                          _project.IsDirty = True
                           InvalidateAllPanels(_skControl, _miniMapControl)
                       End Sub
         })
