@@ -1038,7 +1038,9 @@ Public Module SubsAndFunctions
         Dim o2 = ApplyAnchorOffset(p2, c.ToAnchor)
         Dim path As New SKPath()
         path.MoveTo(p1) : path.LineTo(o1)
-        path.AddPath(BuildOrthogonalPath(o1, c.FromAnchor, o2, c.ToAnchor, _project))
+        Using route = BuildOrthogonalPath(o1, c.FromAnchor, o2, c.ToAnchor, _project)
+            path.AddPath(route)
+        End Using
         path.LineTo(o2) : path.LineTo(p2)
 
 

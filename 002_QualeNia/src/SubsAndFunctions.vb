@@ -2392,7 +2392,9 @@ Public Module SubsAndFunctions
         Dim endOffset = ApplyAnchorOffset(toPoint, c.ToAnchor)
         Dim orthPath As New SKPath()
         orthPath.MoveTo(fromPoint) : orthPath.LineTo(startOffset)
-        orthPath.AddPath(BuildOrthogonalPath(startOffset, c.FromAnchor, endOffset, c.ToAnchor, _project))
+        Using route = BuildOrthogonalPath(startOffset, c.FromAnchor, endOffset, c.ToAnchor, _project)
+            orthPath.AddPath(route)
+        End Using
         orthPath.LineTo(endOffset) : orthPath.LineTo(toPoint)
 
         ' 4) Kreiraj "stroke" path za hit test
