@@ -1928,7 +1928,7 @@ Public Module SubsAndFunctions
 
                 If screenX > 8 OrElse major Then
                     paint.Color = If(major, New SKColor(90, 90, 90), New SKColor(60, 60, 60))
-                    canvas.DrawLine(CSng(x), CSng(worldTop), CSng(x), CSng(worldBottom), paint)
+                    canvas.DrawLine(CSng(x), worldTop, CSng(x), worldBottom, paint)
                 End If
                 x += gridSize
             End While
@@ -1943,7 +1943,7 @@ Public Module SubsAndFunctions
 
                 If screenY > 8 OrElse major Then
                     paint.Color = If(major, New SKColor(90, 90, 90), New SKColor(60, 60, 60))
-                    canvas.DrawLine(CSng(worldLeft), CSng(y), CSng(worldRight), CSng(y), paint)
+                    canvas.DrawLine(worldLeft, CSng(y), worldRight, CSng(y), paint)
                 End If
                 y += gridSize
             End While
