@@ -2075,8 +2075,7 @@ Public Module SubsAndFunctions
     ''' This is the inverse of WorldToScreen. Zoom must be non-zero.
     ''' </summary>
     Public Function ScreenToWorld(pt As SKPoint, Offset As SKPoint, Zoom As Single) As SKPoint
-        Dim p = New SKPoint((pt.X - Offset.X) / Zoom, (pt.Y - Offset.Y) / Zoom)
-        Return p
+        Return New SKPoint((pt.X - Offset.X) / Zoom, (pt.Y - Offset.Y) / Zoom)
     End Function
 
     Public Sub DrawArrow(canvas As SKCanvas, pos As SKPoint, dir As SKPoint, _arrowPath As SKPath, relationArrowPaint As SKPaint)
@@ -2226,8 +2225,7 @@ Public Module SubsAndFunctions
     ''' (210,120).
     ''' </summary>
     Public Function WorldToScreen(pt As SKPoint, offset As SKPoint, zoom As Single) As SKPoint
-        Dim p = New SKPoint(pt.X * zoom + offset.X, pt.Y * zoom + offset.Y)
-        Return p
+        Return New SKPoint(pt.X * zoom + offset.X, pt.Y * zoom + offset.Y)
     End Function
 
     ' ============================================================
