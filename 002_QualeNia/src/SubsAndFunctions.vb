@@ -513,7 +513,6 @@ Public Module SubsAndFunctions
         Dim path As New SKPath()
         path.MoveTo(p1)
 
-        Dim offsetDistance As Single = 40
         Dim stubOffset As Single = 20
 
         Dim p1Offset = ApplyAnchorOffset(p1, side1)
@@ -686,7 +685,6 @@ Public Module SubsAndFunctions
     ' ============================================================
     Public Sub DrawFlowContainers(canvas As SKCanvas, _project As DbProject, font As SKFont, ContainerResizeHandle As Single)
         If _project Is Nothing OrElse _project.FlowContainers Is Nothing Then Return
-        Dim handleExtent = ContainerResizeHandle
         For Each container In _project.FlowContainers
             Dim rect As New SKRect(container.X, container.Y, container.X + container.Width, container.Y + container.Height)
             ' The 28-unit header height must match HitTestFlowContainerHeader.
