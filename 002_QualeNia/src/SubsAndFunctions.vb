@@ -330,10 +330,10 @@ Public Module SubsAndFunctions
                                             .StrokeWidth = 2,
                                             .IsAntialias = True
                                         }
-                                                Dim y1 = rect.Left + rect.Width * 0.1F
-                                                Dim y2 = rect.Left + rect.Width * 0.9F
-                                                canvas.DrawLine(y1, rect.Top, y1, rect.Bottom, linePaint)
-                                                canvas.DrawLine(y2, rect.Top, y2, rect.Bottom, linePaint)
+                                                Dim x1 = rect.Left + rect.Width * 0.1F
+                                                Dim x2 = rect.Left + rect.Width * 0.9F
+                                                canvas.DrawLine(x1, rect.Top, x1, rect.Bottom, linePaint)
+                                                canvas.DrawLine(x2, rect.Top, x2, rect.Bottom, linePaint)
                                             End Using
                                     End Select
 
@@ -1236,18 +1236,18 @@ Public Module SubsAndFunctions
             .IsAntialias = True,
             .MaskFilter = SKMaskFilter.CreateBlur(SKBlurStyle.Normal, 5)
         }
-                Using redPaint As New SKPaint With {
+                Using markerPaint As New SKPaint With {
                 .Color = If(rel.IsSelected, SKColors.LimeGreen, SKColors.Orange),
                 .IsAntialias = True
             }
                     ' First intersection
                     canvas.DrawCircle(interceptPts(0), 15, capPaint)
-                    canvas.DrawCircle(interceptPts(0), 10, redPaint)
+                    canvas.DrawCircle(interceptPts(0), 10, markerPaint)
 
                     ' Last intersection
                     Dim lastPt = interceptPts(interceptPts.Count - 1)
                     canvas.DrawCircle(lastPt, 15, capPaint)
-                    canvas.DrawCircle(lastPt, 10, redPaint)
+                    canvas.DrawCircle(lastPt, 10, markerPaint)
                 End Using
             End Using
         End If
