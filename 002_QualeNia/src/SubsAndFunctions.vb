@@ -42,9 +42,9 @@ Public Module SubsAndFunctions
             .Items.Clear()
 
             For i As Integer = SyncLogs.Count - 1 To 0 Step -1
-                Dim eLi = .Items.Add(SyncLogs(i).LogDateTime)
-                eLi.SubItems.Add(SyncLogs(i).Info)
-                eLi.ForeColor = AlertColor(SyncLogs(i).AlertMode)
+                Dim item = .Items.Add(SyncLogs(i).LogDateTime)
+                item.SubItems.Add(SyncLogs(i).Info)
+                item.ForeColor = AlertColor(SyncLogs(i).AlertMode)
             Next
 
             .AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
@@ -798,12 +798,12 @@ Public Module SubsAndFunctions
     End Function
 
     Public Sub AddZoneToListView(z As DbZone, LvZones As ListView)
-        Dim x = New ListViewItem(z.Name)
-        With x
+        Dim item = New ListViewItem(z.Name)
+        With item
             .Tag = z.Id
             .BackColor = Color.FromArgb(z.Color.Alpha, z.Color.Red, z.Color.Green, z.Color.Blue)
         End With
-        LvZones.Items.Add(x)
+        LvZones.Items.Add(item)
     End Sub
     Public Function GetZoneColor(zoneId As Guid?, zones As List(Of DbZone)) As SKColor
         ' A missing zone id, or one with no matching zone, gives neutral grey.
