@@ -74,16 +74,16 @@ Partial Class FrmAddEditTable
         Me.ToolStripButton3 = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator13 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripDropDownButton1 = New System.Windows.Forms.ToolStripDropDownButton()
-        Me.ToolStripMenuItem4 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem5 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.EntitiesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.EntityUsedPagesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator14 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripMenuItem6 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem7 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ParentMenuToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ChildMenuToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator15 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripMenuItem8 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem9 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SecurityProfileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SecurityRulesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator16 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripMenuItem10 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GenericLogToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator18 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripLabel6 = New System.Windows.Forms.ToolStripLabel()
         Me.TxtTableName = New System.Windows.Forms.ToolStripTextBox()
@@ -790,7 +790,7 @@ Partial Class FrmAddEditTable
         'ToolStripDropDownButton1
         '
         Me.ToolStripDropDownButton1.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        Me.ToolStripDropDownButton1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem4, Me.ToolStripMenuItem5, Me.ToolStripSeparator14, Me.ToolStripMenuItem6, Me.ToolStripMenuItem7, Me.ToolStripSeparator15, Me.ToolStripMenuItem8, Me.ToolStripMenuItem9, Me.ToolStripSeparator16, Me.ToolStripMenuItem10})
+        Me.ToolStripDropDownButton1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EntitiesToolStripMenuItem, Me.EntityUsedPagesToolStripMenuItem, Me.ToolStripSeparator14, Me.ParentMenuToolStripMenuItem, Me.ChildMenuToolStripMenuItem, Me.ToolStripSeparator15, Me.SecurityProfileToolStripMenuItem, Me.SecurityRulesToolStripMenuItem, Me.ToolStripSeparator16, Me.GenericLogToolStripMenuItem})
         Me.ToolStripDropDownButton1.Font = New System.Drawing.Font("Segoe UI", 11.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ToolStripDropDownButton1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.ToolStripDropDownButton1.ImageTransparentColor = System.Drawing.Color.Magenta
@@ -798,62 +798,62 @@ Partial Class FrmAddEditTable
         Me.ToolStripDropDownButton1.Size = New System.Drawing.Size(135, 36)
         Me.ToolStripDropDownButton1.Text = "Table Templates"
         '
-        'ToolStripMenuItem4
+        'EntitiesToolStripMenuItem
         '
-        Me.ToolStripMenuItem4.Name = "ToolStripMenuItem4"
-        Me.ToolStripMenuItem4.Size = New System.Drawing.Size(203, 24)
-        Me.ToolStripMenuItem4.Text = "Entities"
+        Me.EntitiesToolStripMenuItem.Name = "EntitiesToolStripMenuItem"
+        Me.EntitiesToolStripMenuItem.Size = New System.Drawing.Size(203, 24)
+        Me.EntitiesToolStripMenuItem.Text = "Entities"
         '
-        'ToolStripMenuItem5
+        'EntityUsedPagesToolStripMenuItem
         '
-        Me.ToolStripMenuItem5.Name = "ToolStripMenuItem5"
-        Me.ToolStripMenuItem5.Size = New System.Drawing.Size(203, 24)
-        Me.ToolStripMenuItem5.Text = "Entity Used Pages"
+        Me.EntityUsedPagesToolStripMenuItem.Name = "EntityUsedPagesToolStripMenuItem"
+        Me.EntityUsedPagesToolStripMenuItem.Size = New System.Drawing.Size(203, 24)
+        Me.EntityUsedPagesToolStripMenuItem.Text = "Entity Used Pages"
         '
         'ToolStripSeparator14
         '
         Me.ToolStripSeparator14.Name = "ToolStripSeparator14"
         Me.ToolStripSeparator14.Size = New System.Drawing.Size(200, 6)
         '
-        'ToolStripMenuItem6
+        'ParentMenuToolStripMenuItem
         '
-        Me.ToolStripMenuItem6.Name = "ToolStripMenuItem6"
-        Me.ToolStripMenuItem6.Size = New System.Drawing.Size(203, 24)
-        Me.ToolStripMenuItem6.Text = "Parent Menu"
+        Me.ParentMenuToolStripMenuItem.Name = "ParentMenuToolStripMenuItem"
+        Me.ParentMenuToolStripMenuItem.Size = New System.Drawing.Size(203, 24)
+        Me.ParentMenuToolStripMenuItem.Text = "Parent Menu"
         '
-        'ToolStripMenuItem7
+        'ChildMenuToolStripMenuItem
         '
-        Me.ToolStripMenuItem7.Name = "ToolStripMenuItem7"
-        Me.ToolStripMenuItem7.Size = New System.Drawing.Size(203, 24)
-        Me.ToolStripMenuItem7.Text = "Child Menu"
+        Me.ChildMenuToolStripMenuItem.Name = "ChildMenuToolStripMenuItem"
+        Me.ChildMenuToolStripMenuItem.Size = New System.Drawing.Size(203, 24)
+        Me.ChildMenuToolStripMenuItem.Text = "Child Menu"
         '
         'ToolStripSeparator15
         '
         Me.ToolStripSeparator15.Name = "ToolStripSeparator15"
         Me.ToolStripSeparator15.Size = New System.Drawing.Size(200, 6)
         '
-        'ToolStripMenuItem8
+        'SecurityProfileToolStripMenuItem
         '
-        Me.ToolStripMenuItem8.Name = "ToolStripMenuItem8"
-        Me.ToolStripMenuItem8.Size = New System.Drawing.Size(203, 24)
-        Me.ToolStripMenuItem8.Text = "Security Profile"
+        Me.SecurityProfileToolStripMenuItem.Name = "SecurityProfileToolStripMenuItem"
+        Me.SecurityProfileToolStripMenuItem.Size = New System.Drawing.Size(203, 24)
+        Me.SecurityProfileToolStripMenuItem.Text = "Security Profile"
         '
-        'ToolStripMenuItem9
+        'SecurityRulesToolStripMenuItem
         '
-        Me.ToolStripMenuItem9.Name = "ToolStripMenuItem9"
-        Me.ToolStripMenuItem9.Size = New System.Drawing.Size(203, 24)
-        Me.ToolStripMenuItem9.Text = "Security Rules"
+        Me.SecurityRulesToolStripMenuItem.Name = "SecurityRulesToolStripMenuItem"
+        Me.SecurityRulesToolStripMenuItem.Size = New System.Drawing.Size(203, 24)
+        Me.SecurityRulesToolStripMenuItem.Text = "Security Rules"
         '
         'ToolStripSeparator16
         '
         Me.ToolStripSeparator16.Name = "ToolStripSeparator16"
         Me.ToolStripSeparator16.Size = New System.Drawing.Size(200, 6)
         '
-        'ToolStripMenuItem10
+        'GenericLogToolStripMenuItem
         '
-        Me.ToolStripMenuItem10.Name = "ToolStripMenuItem10"
-        Me.ToolStripMenuItem10.Size = New System.Drawing.Size(203, 24)
-        Me.ToolStripMenuItem10.Text = "Generic Log"
+        Me.GenericLogToolStripMenuItem.Name = "GenericLogToolStripMenuItem"
+        Me.GenericLogToolStripMenuItem.Size = New System.Drawing.Size(203, 24)
+        Me.GenericLogToolStripMenuItem.Text = "Generic Log"
         '
         'ToolStripSeparator18
         '

@@ -511,7 +511,7 @@ Partial Public Class FrmAddEditTable
 
     End Sub
 
-    Private Sub ToolStripMenuItem10_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem10.Click
+    Private Sub GenericLogToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GenericLogToolStripMenuItem.Click
         ApplyTemplate(
 "table:general_log
       columns:
@@ -520,7 +520,7 @@ Partial Public Class FrmAddEditTable
       info > text")
     End Sub
 
-    Private Sub ToolStripMenuItem9_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem9.Click
+    Private Sub SecurityRulesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SecurityRulesToolStripMenuItem.Click
         ApplyTemplate(
 "table:entity_security_permissions
       columns:
@@ -532,7 +532,7 @@ Partial Public Class FrmAddEditTable
       readonly > boolean")
     End Sub
 
-    Private Sub ToolStripMenuItem8_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem8.Click
+    Private Sub SecurityProfileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SecurityProfileToolStripMenuItem.Click
         ApplyTemplate(
 "table:entity_security
       columns:
@@ -540,7 +540,7 @@ Partial Public Class FrmAddEditTable
       group_name > varchar(45)")
     End Sub
 
-    Private Sub ToolStripMenuItem7_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem7.Click
+    Private Sub ChildMenuToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ChildMenuToolStripMenuItem.Click
         ApplyTemplate(
 "table:portal_menu_childs
       columns:
@@ -553,7 +553,7 @@ Partial Public Class FrmAddEditTable
       icon > varchar(100)")
     End Sub
 
-    Private Sub ToolStripMenuItem6_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem6.Click
+    Private Sub ParentMenuToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ParentMenuToolStripMenuItem.Click
         ApplyTemplate(
 "table:portal_menu_parents
       columns:
@@ -568,7 +568,7 @@ Partial Public Class FrmAddEditTable
       icon_section > varchar(200)")
     End Sub
 
-    Private Sub ToolStripMenuItem5_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem5.Click
+    Private Sub EntityUsedPagesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EntityUsedPagesToolStripMenuItem.Click
         ApplyTemplate(
 "table:entity_used_pages
       columns:
@@ -578,7 +578,7 @@ Partial Public Class FrmAddEditTable
       html_id > varchar(200)")
     End Sub
 
-    Private Sub ToolStripMenuItem4_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem4.Click
+    Private Sub EntitiesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EntitiesToolStripMenuItem.Click
         ApplyTemplate(
 "table:entities
       columns:

@@ -43,16 +43,16 @@ Partial Public Class FrmAddEditTable
     Friend WithEvents CbCharSet As ToolStripComboBox
     Friend WithEvents ToolStripSeparator13 As ToolStripSeparator
     Friend WithEvents ToolStripDropDownButton1 As ToolStripDropDownButton
-    Friend WithEvents ToolStripMenuItem4 As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem5 As ToolStripMenuItem
+    Friend WithEvents EntitiesToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents EntityUsedPagesToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator14 As ToolStripSeparator
-    Friend WithEvents ToolStripMenuItem6 As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem7 As ToolStripMenuItem
+    Friend WithEvents ParentMenuToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ChildMenuToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator15 As ToolStripSeparator
-    Friend WithEvents ToolStripMenuItem8 As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem9 As ToolStripMenuItem
+    Friend WithEvents SecurityProfileToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SecurityRulesToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator16 As ToolStripSeparator
-    Friend WithEvents ToolStripMenuItem10 As ToolStripMenuItem
+    Friend WithEvents GenericLogToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator18 As ToolStripSeparator
     Friend WithEvents ToolStripLabel6 As ToolStripLabel
     Friend WithEvents TxtTableName As ToolStripTextBox
