@@ -34,7 +34,7 @@ Public Class TableEditorTests
         Dim box = QualeNia.My.MyProject.Forms.FrmMsgBox
         box.Show()
         Try
-            ViewerTests.Invoke(frm, "ToolStripButton3_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "TsbSaveAndClose_Click", Nothing, EventArgs.Empty)
             Return Nothing
         Catch ex As TargetInvocationException When TypeOf ex.InnerException Is InvalidOperationException
             Return box.Label1.Text

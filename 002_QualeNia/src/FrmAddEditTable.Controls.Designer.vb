@@ -51,9 +51,9 @@ Partial Class FrmAddEditTable
     Friend WithEvents TxtComments As TextBox
     Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
     Friend WithEvents ToolStrip1 As ToolStrip
-    Friend WithEvents ToolStripButton1 As ToolStripButton
+    Friend WithEvents TsbCloseWithoutSaving As ToolStripButton
     Friend WithEvents ToolStrip5 As ToolStrip
-    Friend WithEvents ToolStripButton3 As ToolStripButton
+    Friend WithEvents TsbSaveAndClose As ToolStripButton
     Friend WithEvents ToolStripSeparator17 As ToolStripSeparator
     Friend WithEvents ToolStripLabel8 As ToolStripLabel
     Friend WithEvents TxtIncrement As ToolStripTextBox

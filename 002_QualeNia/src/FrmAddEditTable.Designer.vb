@@ -48,7 +48,7 @@ Partial Class FrmAddEditTable
         Me.ToolStripSeparator6 = New System.Windows.Forms.ToolStripSeparator()
         Me.TsbResizeColumns = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripButton2 = New System.Windows.Forms.ToolStripButton()
+        Me.TsbToggleIndexes = New System.Windows.Forms.ToolStripButton()
         Me.KryptonPage3 = New Krypton.Navigator.KryptonPage()
         Me.ToolStrip2 = New System.Windows.Forms.ToolStrip()
         Me.TsbStandardInsertAdd = New System.Windows.Forms.ToolStripButton()
@@ -60,7 +60,7 @@ Partial Class FrmAddEditTable
         Me.KryptonPage4 = New Krypton.Navigator.KryptonPage()
         Me.TxtComments = New System.Windows.Forms.TextBox()
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
-        Me.ToolStripButton1 = New System.Windows.Forms.ToolStripButton()
+        Me.TsbCloseWithoutSaving = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator17 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripLabel8 = New System.Windows.Forms.ToolStripLabel()
         Me.TxtIncrement = New System.Windows.Forms.ToolStripTextBox()
@@ -71,7 +71,7 @@ Partial Class FrmAddEditTable
         Me.ToolStripLabel10 = New System.Windows.Forms.ToolStripLabel()
         Me.CbCollation = New System.Windows.Forms.ToolStripComboBox()
         Me.ToolStrip5 = New System.Windows.Forms.ToolStrip()
-        Me.ToolStripButton3 = New System.Windows.Forms.ToolStripButton()
+        Me.TsbSaveAndClose = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator13 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripDropDownButton1 = New System.Windows.Forms.ToolStripDropDownButton()
         Me.EntitiesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -91,7 +91,7 @@ Partial Class FrmAddEditTable
         Me.ToolStripLabel7 = New System.Windows.Forms.ToolStripLabel()
         Me.CbTableType = New System.Windows.Forms.ToolStripComboBox()
         Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripButton4 = New System.Windows.Forms.ToolStripButton()
+        Me.TsbResizeColumnsStandardInsert = New System.Windows.Forms.ToolStripButton()
         Me.WindowHeaderDarkMode1 = New QualeNia.WindowHeaderDarkMode(Me.components)
         CType(Me.KryptonNavigator1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.KryptonNavigator1.SuspendLayout()
@@ -471,7 +471,7 @@ Partial Class FrmAddEditTable
         Me.ToolStrip4.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.ToolStrip4.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
         Me.ToolStrip4.ImageScalingSize = New System.Drawing.Size(32, 32)
-        Me.ToolStrip4.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TsbColumnsAdd, Me.TsbColumsRemove, Me.ToolStripSeparator5, Me.TsbUp, Me.TsbDown, Me.ToolStripSeparator6, Me.TsbResizeColumns, Me.ToolStripSeparator2, Me.ToolStripButton2})
+        Me.ToolStrip4.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TsbColumnsAdd, Me.TsbColumsRemove, Me.ToolStripSeparator5, Me.TsbUp, Me.TsbDown, Me.ToolStripSeparator6, Me.TsbResizeColumns, Me.ToolStripSeparator2, Me.TsbToggleIndexes})
         Me.ToolStrip4.Location = New System.Drawing.Point(985, 0)
         Me.ToolStrip4.Margin = New System.Windows.Forms.Padding(0, 2, 0, 0)
         Me.ToolStrip4.Name = "ToolStrip4"
@@ -539,14 +539,14 @@ Partial Class FrmAddEditTable
         Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
         Me.ToolStripSeparator2.Size = New System.Drawing.Size(34, 6)
         '
-        'ToolStripButton2
+        'TsbToggleIndexes
         '
-        Me.ToolStripButton2.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.ToolStripButton2.Image = My.Resources.Resources.relation
-        Me.ToolStripButton2.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ToolStripButton2.Name = "ToolStripButton2"
-        Me.ToolStripButton2.Size = New System.Drawing.Size(34, 36)
-        Me.ToolStripButton2.Text = "Indexes"
+        Me.TsbToggleIndexes.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.TsbToggleIndexes.Image = My.Resources.Resources.relation
+        Me.TsbToggleIndexes.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.TsbToggleIndexes.Name = "TsbToggleIndexes"
+        Me.TsbToggleIndexes.Size = New System.Drawing.Size(34, 36)
+        Me.TsbToggleIndexes.Text = "Indexes"
         '
         'KryptonPage3
         '
@@ -570,7 +570,7 @@ Partial Class FrmAddEditTable
         Me.ToolStrip2.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.ToolStrip2.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
         Me.ToolStrip2.ImageScalingSize = New System.Drawing.Size(32, 32)
-        Me.ToolStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TsbStandardInsertAdd, Me.TsbStandardInsertRemove, Me.ToolStripSeparator3, Me.TsbStandardInsertClear, Me.ToolStripSeparator7, Me.ToolStripButton4})
+        Me.ToolStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TsbStandardInsertAdd, Me.TsbStandardInsertRemove, Me.ToolStripSeparator3, Me.TsbStandardInsertClear, Me.ToolStripSeparator7, Me.TsbResizeColumnsStandardInsert})
         Me.ToolStrip2.Location = New System.Drawing.Point(985, 0)
         Me.ToolStrip2.Margin = New System.Windows.Forms.Padding(0, 2, 0, 0)
         Me.ToolStrip2.Name = "ToolStrip2"
@@ -673,21 +673,21 @@ Partial Class FrmAddEditTable
         Me.ToolStrip1.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.ToolStrip1.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
         Me.ToolStrip1.ImageScalingSize = New System.Drawing.Size(32, 32)
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripButton1, Me.ToolStripSeparator17, Me.ToolStripLabel8, Me.TxtIncrement, Me.ToolStripSeparator20, Me.ToolStripLabel9, Me.CbCharSet, Me.ToolStripSeparator21, Me.ToolStripLabel10, Me.CbCollation})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TsbCloseWithoutSaving, Me.ToolStripSeparator17, Me.ToolStripLabel8, Me.TxtIncrement, Me.ToolStripSeparator20, Me.ToolStripLabel9, Me.CbCharSet, Me.ToolStripSeparator21, Me.ToolStripLabel10, Me.CbCollation})
         Me.ToolStrip1.Location = New System.Drawing.Point(0, 39)
         Me.ToolStrip1.Name = "ToolStrip1"
         Me.ToolStrip1.Size = New System.Drawing.Size(1104, 39)
         Me.ToolStrip1.TabIndex = 4
         Me.ToolStrip1.Text = "ToolStrip1"
         '
-        'ToolStripButton1
+        'TsbCloseWithoutSaving
         '
-        Me.ToolStripButton1.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.ToolStripButton1.Image = My.Resources.Resources.times
-        Me.ToolStripButton1.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ToolStripButton1.Name = "ToolStripButton1"
-        Me.ToolStripButton1.Size = New System.Drawing.Size(36, 36)
-        Me.ToolStripButton1.Text = "Close Without Saving"
+        Me.TsbCloseWithoutSaving.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.TsbCloseWithoutSaving.Image = My.Resources.Resources.times
+        Me.TsbCloseWithoutSaving.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.TsbCloseWithoutSaving.Name = "TsbCloseWithoutSaving"
+        Me.TsbCloseWithoutSaving.Size = New System.Drawing.Size(36, 36)
+        Me.TsbCloseWithoutSaving.Text = "Close Without Saving"
         '
         'ToolStripSeparator17
         '
@@ -766,21 +766,21 @@ Partial Class FrmAddEditTable
         Me.ToolStrip5.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.ToolStrip5.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
         Me.ToolStrip5.ImageScalingSize = New System.Drawing.Size(32, 32)
-        Me.ToolStrip5.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripButton3, Me.ToolStripSeparator13, Me.ToolStripDropDownButton1, Me.ToolStripSeparator18, Me.ToolStripLabel6, Me.TxtTableName, Me.ToolStripSeparator19, Me.ToolStripLabel7, Me.CbTableType})
+        Me.ToolStrip5.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TsbSaveAndClose, Me.ToolStripSeparator13, Me.ToolStripDropDownButton1, Me.ToolStripSeparator18, Me.ToolStripLabel6, Me.TxtTableName, Me.ToolStripSeparator19, Me.ToolStripLabel7, Me.CbTableType})
         Me.ToolStrip5.Location = New System.Drawing.Point(0, 0)
         Me.ToolStrip5.Name = "ToolStrip5"
         Me.ToolStrip5.Size = New System.Drawing.Size(1104, 39)
         Me.ToolStrip5.TabIndex = 5
         Me.ToolStrip5.Text = "ToolStrip5"
         '
-        'ToolStripButton3
+        'TsbSaveAndClose
         '
-        Me.ToolStripButton3.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.ToolStripButton3.Image = My.Resources.Resources.save
-        Me.ToolStripButton3.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ToolStripButton3.Name = "ToolStripButton3"
-        Me.ToolStripButton3.Size = New System.Drawing.Size(36, 36)
-        Me.ToolStripButton3.Text = "Save And Close"
+        Me.TsbSaveAndClose.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.TsbSaveAndClose.Image = My.Resources.Resources.save
+        Me.TsbSaveAndClose.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.TsbSaveAndClose.Name = "TsbSaveAndClose"
+        Me.TsbSaveAndClose.Size = New System.Drawing.Size(36, 36)
+        Me.TsbSaveAndClose.Text = "Save And Close"
         '
         'ToolStripSeparator13
         '
@@ -909,14 +909,14 @@ Partial Class FrmAddEditTable
         Me.ToolStripSeparator7.Name = "ToolStripSeparator7"
         Me.ToolStripSeparator7.Size = New System.Drawing.Size(34, 6)
         '
-        'ToolStripButton4
+        'TsbResizeColumnsStandardInsert
         '
-        Me.ToolStripButton4.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.ToolStripButton4.Image = My.Resources.Resources.column_resize
-        Me.ToolStripButton4.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ToolStripButton4.Name = "ToolStripButton4"
-        Me.ToolStripButton4.Size = New System.Drawing.Size(34, 36)
-        Me.ToolStripButton4.Text = "Resize Columns"
+        Me.TsbResizeColumnsStandardInsert.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.TsbResizeColumnsStandardInsert.Image = My.Resources.Resources.column_resize
+        Me.TsbResizeColumnsStandardInsert.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.TsbResizeColumnsStandardInsert.Name = "TsbResizeColumnsStandardInsert"
+        Me.TsbResizeColumnsStandardInsert.Size = New System.Drawing.Size(34, 36)
+        Me.TsbResizeColumnsStandardInsert.Text = "Resize Columns"
         '
         'WindowHeaderDarkMode1
         '

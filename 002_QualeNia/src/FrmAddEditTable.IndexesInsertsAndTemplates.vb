@@ -502,7 +502,7 @@ Partial Public Class FrmAddEditTable
         ' zero wide and could not be clicked; it keeps its designer width (200) instead.
         TxtTableName.TextBox.MinimumSize = New Size(200, 0)
 
-        ' The side panel starts hidden. ToolStripButton2 toggles it.
+        ' The side panel starts hidden. TsbToggleIndexes toggles it.
         SplitContainer1.Panel2Collapsed = True
 
         WindowHeaderDarkMode1.Apply()
@@ -595,7 +595,7 @@ Partial Public Class FrmAddEditTable
     End Sub
 
 
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
+    Private Sub TsbSaveAndClose_Click(sender As Object, e As EventArgs) Handles TsbSaveAndClose.Click
         ' An empty name is rejected before ValidateBeforeSave runs, and the table is not touched.
         If String.IsNullOrWhiteSpace(TxtTableName.Text) Then
             FrmMsgBox.ShowMessage(Me, "Table name is required.", FrmMsgBox.msgButtonMode.msgOkOnly, FrmMsgBox.msgAlertMode.msgInfo)
@@ -628,7 +628,7 @@ Partial Public Class FrmAddEditTable
         Close()
     End Sub
 
-    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles ToolStripButton1.Click
+    Private Sub TsbCloseWithoutSaving_Click(sender As Object, e As EventArgs) Handles TsbCloseWithoutSaving.Click
         DialogResult = DialogResult.Cancel
         Close()
     End Sub
@@ -664,7 +664,7 @@ Partial Public Class FrmAddEditTable
         End Using
     End Sub
 
-    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
+    Private Sub TsbToggleIndexes_Click(sender As Object, e As EventArgs) Handles TsbToggleIndexes.Click
         SplitContainer1.Panel2Collapsed = Not SplitContainer1.Panel2Collapsed
     End Sub
 
@@ -754,7 +754,7 @@ Partial Public Class FrmAddEditTable
         End Select
     End Sub
 
-    Private Sub ToolStripButton4_Click(sender As Object, e As EventArgs) Handles ToolStripButton4.Click
+    Private Sub TsbResizeColumnsStandardInsert_Click(sender As Object, e As EventArgs) Handles TsbResizeColumnsStandardInsert.Click
 
         If LvStandardInsert.Columns.Count = 0 Then
             Return

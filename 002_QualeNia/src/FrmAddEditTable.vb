@@ -64,10 +64,10 @@ Partial Public Class FrmAddEditTable
     Friend WithEvents CbCollation As ToolStripComboBox
     Friend WithEvents SplitContainer1 As SplitContainer
     Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
-    Friend WithEvents ToolStripButton2 As ToolStripButton
+    Friend WithEvents TsbToggleIndexes As ToolStripButton
     Friend WithEvents WindowHeaderDarkMode1 As WindowHeaderDarkMode
     Friend WithEvents ToolStripSeparator7 As ToolStripSeparator
-    Friend WithEvents ToolStripButton4 As ToolStripButton
+    Friend WithEvents TsbResizeColumnsStandardInsert As ToolStripButton
 
     Private _isEditMode As Boolean
     Private _originalTable As DbTable
