@@ -318,7 +318,7 @@ Partial Public Class FrmAddEditTable
     Private Sub LvColumns_SubItemClicked(sender As Object, e As SubItemEventArgs) Handles LvColumns.SubItemClicked
         Dim it As ListViewItem = e.Item
         Dim col As DbColumn = CType(it.Tag, DbColumn)
-        CurrentEditingColumn = e.Item.Index
+        CurrentEditingRow = e.Item.Index
 
 
         Select Case e.SubItem

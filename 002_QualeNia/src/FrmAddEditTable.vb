@@ -76,11 +76,11 @@ Partial Public Class FrmAddEditTable
 
 #Region "Inline Cell Editing"
     ''' <summary>
-    ''' -1 means no cell is being edited, because valid ListView column indexes start at 0. Reset it
-    ''' to -1 when an edit ends so a later event does not act on a column that is no longer being
+    ''' -1 means no cell is being edited, because valid ListView item indexes start at 0. Reset it
+    ''' to -1 when an edit ends so a later event does not act on a row that is no longer being
     ''' edited.
     ''' </summary>
-    Dim CurrentEditingColumn As Integer = -1 ' Suivi de la cellule en cours d'édition
+    Dim CurrentEditingRow As Integer = -1 ' Suivi de la cellule en cours d'édition
 
     Dim IgnoreNextMouseDown As Boolean = False
 #End Region
