@@ -243,15 +243,15 @@ Public Class TableEditorTests
         Using frm As New FrmDDLTableShow()
             frm.Show()
             Assert.Throws(Of InvalidOperationException)(Sub() frm.ShowMe(t))
-            Assert.True(frm.CheckBox1.Visible)
+            Assert.True(frm.ChkIncludeFKs.Visible)
             Assert.Equal(ddl, frm.MySQL_DDL.Text)
-            frm.CheckBox1.Checked = True
+            frm.ChkIncludeFKs.Checked = True
             Assert.Equal(ddl & Environment.NewLine & fk, frm.MySQL_DDL.Text)
-            frm.CheckBox1.Checked = False
+            frm.ChkIncludeFKs.Checked = False
             Assert.Equal(ddl, frm.MySQL_DDL.Text)
             ' Copy with the text cleared copies nothing instead of throwing.
             frm.MySQL_DDL.Text = ""
-            ViewerTests.Invoke(frm, "Button2_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "CmdCopy_Click", Nothing, EventArgs.Empty)
         End Using
     End Sub
 

@@ -24,10 +24,10 @@ Partial Class FrmDDLTableShow
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.MySQL_DDL = New EasyScintilla.SimpleEditor()
-        Me.Button1 = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.CmdClose = New System.Windows.Forms.Button()
+        Me.CmdCopy = New System.Windows.Forms.Button()
         Me.WindowHeaderDarkMode1 = New QualeNia.WindowHeaderDarkMode(Me.components)
-        Me.CheckBox1 = New System.Windows.Forms.CheckBox()
+        Me.ChkIncludeFKs = New System.Windows.Forms.CheckBox()
         Me.SuspendLayout()
         '
         'MySQL_DDL
@@ -41,65 +41,65 @@ Partial Class FrmDDLTableShow
         Me.MySQL_DDL.TabIndex = 0
         Me.MySQL_DDL.Text = "SimpleEditor1"
         '
-        'Button1
+        'CmdClose
         '
-        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.Button1.FlatAppearance.BorderSize = 0
-        Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Button1.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button1.ForeColor = System.Drawing.Color.Lime
-        Me.Button1.Location = New System.Drawing.Point(787, 407)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 40)
-        Me.Button1.TabIndex = 1
-        Me.Button1.Text = "Close"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.CmdClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.CmdClose.FlatAppearance.BorderSize = 0
+        Me.CmdClose.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.CmdClose.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CmdClose.ForeColor = System.Drawing.Color.Lime
+        Me.CmdClose.Location = New System.Drawing.Point(787, 407)
+        Me.CmdClose.Name = "CmdClose"
+        Me.CmdClose.Size = New System.Drawing.Size(75, 40)
+        Me.CmdClose.TabIndex = 1
+        Me.CmdClose.Text = "Close"
+        Me.CmdClose.UseVisualStyleBackColor = True
         '
-        'Button2
+        'CmdCopy
         '
-        Me.Button2.FlatAppearance.BorderSize = 0
-        Me.Button2.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Button2.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button2.ForeColor = System.Drawing.Color.DodgerBlue
-        Me.Button2.Location = New System.Drawing.Point(706, 407)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(75, 40)
-        Me.Button2.TabIndex = 2
-        Me.Button2.Text = "Copy"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.CmdCopy.FlatAppearance.BorderSize = 0
+        Me.CmdCopy.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.CmdCopy.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CmdCopy.ForeColor = System.Drawing.Color.DodgerBlue
+        Me.CmdCopy.Location = New System.Drawing.Point(706, 407)
+        Me.CmdCopy.Name = "CmdCopy"
+        Me.CmdCopy.Size = New System.Drawing.Size(75, 40)
+        Me.CmdCopy.TabIndex = 2
+        Me.CmdCopy.Text = "Copy"
+        Me.CmdCopy.UseVisualStyleBackColor = True
         '
         'WindowHeaderDarkMode1
         '
         Me.WindowHeaderDarkMode1.TargetForm = Me
         '
-        'CheckBox1
+        'ChkIncludeFKs
         '
-        Me.CheckBox1.Appearance = System.Windows.Forms.Appearance.Button
-        Me.CheckBox1.BackColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.CheckBox1.FlatAppearance.BorderSize = 0
-        Me.CheckBox1.FlatAppearance.CheckedBackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.CheckBox1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.CheckBox1.Font = New System.Drawing.Font("Segoe UI Semibold", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.CheckBox1.ForeColor = System.Drawing.Color.White
-        Me.CheckBox1.Location = New System.Drawing.Point(12, 407)
-        Me.CheckBox1.Name = "CheckBox1"
-        Me.CheckBox1.Size = New System.Drawing.Size(113, 40)
-        Me.CheckBox1.TabIndex = 3
-        Me.CheckBox1.Text = "Include FK's"
-        Me.CheckBox1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        Me.CheckBox1.UseVisualStyleBackColor = False
-        Me.CheckBox1.Visible = False
+        Me.ChkIncludeFKs.Appearance = System.Windows.Forms.Appearance.Button
+        Me.ChkIncludeFKs.BackColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.ChkIncludeFKs.FlatAppearance.BorderSize = 0
+        Me.ChkIncludeFKs.FlatAppearance.CheckedBackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.ChkIncludeFKs.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.ChkIncludeFKs.Font = New System.Drawing.Font("Segoe UI Semibold", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ChkIncludeFKs.ForeColor = System.Drawing.Color.White
+        Me.ChkIncludeFKs.Location = New System.Drawing.Point(12, 407)
+        Me.ChkIncludeFKs.Name = "ChkIncludeFKs"
+        Me.ChkIncludeFKs.Size = New System.Drawing.Size(113, 40)
+        Me.ChkIncludeFKs.TabIndex = 3
+        Me.ChkIncludeFKs.Text = "Include FK's"
+        Me.ChkIncludeFKs.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.ChkIncludeFKs.UseVisualStyleBackColor = False
+        Me.ChkIncludeFKs.Visible = False
         '
         'FrmDDLTableShow
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer))
-        Me.CancelButton = Me.Button1
+        Me.CancelButton = Me.CmdClose
         Me.ClientSize = New System.Drawing.Size(874, 461)
-        Me.Controls.Add(Me.CheckBox1)
-        Me.Controls.Add(Me.Button2)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.ChkIncludeFKs)
+        Me.Controls.Add(Me.CmdCopy)
+        Me.Controls.Add(Me.CmdClose)
         Me.Controls.Add(Me.MySQL_DDL)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Name = "FrmDDLTableShow"
@@ -110,8 +110,8 @@ Partial Class FrmDDLTableShow
     End Sub
 
     Friend WithEvents MySQL_DDL As EasyScintilla.SimpleEditor
-    Friend WithEvents Button1 As Button
-    Friend WithEvents Button2 As Button
+    Friend WithEvents CmdClose As Button
+    Friend WithEvents CmdCopy As Button
     Friend WithEvents WindowHeaderDarkMode1 As WindowHeaderDarkMode
-    Friend WithEvents CheckBox1 As CheckBox
+    Friend WithEvents ChkIncludeFKs As CheckBox
 End Class

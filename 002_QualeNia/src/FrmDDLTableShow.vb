@@ -9,7 +9,7 @@ Public Class FrmDDLTableShow
         Table = SelectedTable
         MySQL_DDL.Text = Table.GenerateDDL()
         ' The Include FK's toggle is hidden in the designer; it only has a table on this path.
-        CheckBox1.Visible = True
+        ChkIncludeFKs.Visible = True
         Me.ShowDialog()
     End Sub
 
@@ -18,17 +18,17 @@ Public Class FrmDDLTableShow
         Me.ShowDialog()
     End Sub
 
-    Private Sub FrmDDLShow_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmDDLTableShow_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         MySQL_DDL.Styler = New Style_MySql
         WindowHeaderDarkMode1.Apply()
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
+    Private Sub ChkIncludeFKs_CheckedChanged(sender As Object, e As EventArgs) Handles ChkIncludeFKs.CheckedChanged
         ' Rebuilt from the table on every toggle, so unchecking drops the FK statements and
         ' rechecking does not append them twice. Table is set only by ShowMe(DbTable).
         MySQL_DDL.Text = Table.GenerateDDL()
 
-        If CheckBox1.Checked = True Then
+        If ChkIncludeFKs.Checked = True Then
             Dim FkDdl = Table.GenerateForeignKeyDDL()
 
             MySQL_DDL.Text &= Environment.NewLine & String.Join(Environment.NewLine, FkDdl)
@@ -36,12 +36,12 @@ Public Class FrmDDLTableShow
 
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub CmdCopy_Click(sender As Object, e As EventArgs) Handles CmdCopy.Click
         ' Clipboard.SetText throws when given empty text, so an empty DDL copies nothing.
         If Not String.IsNullOrEmpty(MySQL_DDL.Text) Then Clipboard.SetText(MySQL_DDL.Text)
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub CmdClose_Click(sender As Object, e As EventArgs) Handles CmdClose.Click
         Me.Close()
     End Sub
 End Class
