@@ -153,7 +153,7 @@ Public Class TableEditorTests
             "  FULLTEXT KEY `ft_name` (`key_name`)," & vbCrLf &
             "  CONSTRAINT `fk_x` FOREIGN KEY (`id`) REFERENCES `other` (`id`)" & vbCrLf &
             ") ENGINE=InnoDB DEFAULT CHARSET=utf8mb4 COLLATE=utf8mb4_unicode_ci;")
-        ViewerTests.Invoke(dlg, "Button1_Click", Nothing, EventArgs.Empty)
+        ViewerTests.Invoke(dlg, "CmdSave_Click", Nothing, EventArgs.Empty)
         Dim t = ViewerTests.Field(Of DbTable)(dlg, "_answer")
         Assert.Equal("orders", t.Name)
         Assert.Equal({"id", "code", "total", "kind", "key_name", "index_no"}, t.Columns.Select(Function(c) c.Name))

@@ -23,39 +23,39 @@ Partial Class FrmAddFrmSQL
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me.Button2 = New System.Windows.Forms.Button()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.CmdCancel = New System.Windows.Forms.Button()
+        Me.CmdSave = New System.Windows.Forms.Button()
         Me.WindowHeaderDarkMode1 = New QualeNia.WindowHeaderDarkMode(Me.components)
         Me.MySQL_DDL = New EasyScintilla.SimpleEditor()
         Me.SuspendLayout()
         '
-        'Button2
+        'CmdCancel
         '
-        Me.Button2.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.Button2.FlatAppearance.BorderSize = 0
-        Me.Button2.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Button2.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button2.ForeColor = System.Drawing.Color.DodgerBlue
-        Me.Button2.Location = New System.Drawing.Point(12, 386)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(75, 40)
-        Me.Button2.TabIndex = 4
-        Me.Button2.Text = "Cancel"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.CmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.CmdCancel.FlatAppearance.BorderSize = 0
+        Me.CmdCancel.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.CmdCancel.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CmdCancel.ForeColor = System.Drawing.Color.DodgerBlue
+        Me.CmdCancel.Location = New System.Drawing.Point(12, 386)
+        Me.CmdCancel.Name = "CmdCancel"
+        Me.CmdCancel.Size = New System.Drawing.Size(75, 40)
+        Me.CmdCancel.TabIndex = 4
+        Me.CmdCancel.Text = "Cancel"
+        Me.CmdCancel.UseVisualStyleBackColor = True
         '
-        'Button1
+        'CmdSave
         '
-        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.Button1.FlatAppearance.BorderSize = 0
-        Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Button1.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button1.ForeColor = System.Drawing.Color.Lime
-        Me.Button1.Location = New System.Drawing.Point(563, 386)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 40)
-        Me.Button1.TabIndex = 3
-        Me.Button1.Text = "Save"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.CmdSave.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.CmdSave.FlatAppearance.BorderSize = 0
+        Me.CmdSave.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.CmdSave.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CmdSave.ForeColor = System.Drawing.Color.Lime
+        Me.CmdSave.Location = New System.Drawing.Point(563, 386)
+        Me.CmdSave.Name = "CmdSave"
+        Me.CmdSave.Size = New System.Drawing.Size(75, 40)
+        Me.CmdSave.TabIndex = 3
+        Me.CmdSave.Text = "Save"
+        Me.CmdSave.UseVisualStyleBackColor = True
         '
         'WindowHeaderDarkMode1
         '
@@ -73,15 +73,15 @@ Partial Class FrmAddFrmSQL
         '
         'FrmAddFrmSQL
         '
-        Me.AcceptButton = Me.Button1
+        Me.AcceptButton = Me.CmdSave
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer))
-        Me.CancelButton = Me.Button2
+        Me.CancelButton = Me.CmdCancel
         Me.ClientSize = New System.Drawing.Size(651, 435)
         Me.Controls.Add(Me.MySQL_DDL)
-        Me.Controls.Add(Me.Button2)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.CmdCancel)
+        Me.Controls.Add(Me.CmdSave)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Name = "FrmAddFrmSQL"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
@@ -90,8 +90,8 @@ Partial Class FrmAddFrmSQL
 
     End Sub
 
-    Friend WithEvents Button2 As Button
-    Friend WithEvents Button1 As Button
+    Friend WithEvents CmdCancel As Button
+    Friend WithEvents CmdSave As Button
     Friend WithEvents WindowHeaderDarkMode1 As WindowHeaderDarkMode
     Friend WithEvents MySQL_DDL As EasyScintilla.SimpleEditor
 End Class

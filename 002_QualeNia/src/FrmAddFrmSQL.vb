@@ -507,11 +507,11 @@ Public Class FrmAddFrmSQL
 #End Region
 
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub CmdCancel_Click(sender As Object, e As EventArgs) Handles CmdCancel.Click
         Me.Close()
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub CmdSave_Click(sender As Object, e As EventArgs) Handles CmdSave.Click
         Dim answer As DbTable = ParseCreateTable(MySQL_DDL.Text)
         ' A table without a name is treated as a failed parse. This happens when the header has
         ' neither a backtick name nor a word after TABLE.
