@@ -97,7 +97,7 @@ Public Class DesignerFileTests
     <Fact>
     Public Sub ClosingWithUnsavedWork_CancelOrACancelledReviewKeepsTheProgramOpen_ExitWithoutSavingCloses()
         Using main As New FrmMain()
-            ViewerTests.Invoke(main, "HomeMenuItem1_LabelMouseClick", main, EventArgs.Empty)
+            ViewerTests.Invoke(main, "HmiNewProject_LabelMouseClick", main, EventArgs.Empty)
             DirectCast(main.Nav.Pages(1).Controls(0), MainControl)._project.IsDirty = True
             Dim ask = QualeNia.My.MyProject.Forms.FrmCloseProgram
             Dim closing = Function(answers As (Form, Action)()) As Boolean

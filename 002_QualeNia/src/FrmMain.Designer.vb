@@ -30,9 +30,9 @@ Partial Class FrmMain
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
-        Me.HomeMenuItem3 = New QualeNia.HomeMenuItem()
-        Me.HomeMenuItem2 = New QualeNia.HomeMenuItem()
-        Me.HomeMenuItem1 = New QualeNia.HomeMenuItem()
+        Me.HmiCloseProgram = New QualeNia.HomeMenuItem()
+        Me.HmiOpenProject = New QualeNia.HomeMenuItem()
+        Me.HmiNewProject = New QualeNia.HomeMenuItem()
         Me.WindowHeaderDarkMode1 = New QualeNia.WindowHeaderDarkMode(Me.components)
         CType(Me.Nav, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.Nav.SuspendLayout()
@@ -105,9 +105,9 @@ Partial Class FrmMain
         'Panel1
         '
         Me.Panel1.BackColor = System.Drawing.Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer))
-        Me.Panel1.Controls.Add(Me.HomeMenuItem3)
-        Me.Panel1.Controls.Add(Me.HomeMenuItem2)
-        Me.Panel1.Controls.Add(Me.HomeMenuItem1)
+        Me.Panel1.Controls.Add(Me.HmiCloseProgram)
+        Me.Panel1.Controls.Add(Me.HmiOpenProject)
+        Me.Panel1.Controls.Add(Me.HmiNewProject)
         Me.Panel1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Panel1.ForeColor = System.Drawing.Color.White
         Me.Panel1.Location = New System.Drawing.Point(3, 3)
@@ -135,45 +135,45 @@ Partial Class FrmMain
         Me.PictureBox1.TabIndex = 0
         Me.PictureBox1.TabStop = False
         '
-        'HomeMenuItem3
+        'HmiCloseProgram
         '
-        Me.HomeMenuItem3.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.HomeMenuItem3.BackColor = System.Drawing.Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer))
-        Me.HomeMenuItem3.LabelImage = My.Resources.Resources.times
-        Me.HomeMenuItem3.LabelText = "Close Program"
-        Me.HomeMenuItem3.Location = New System.Drawing.Point(3, 611)
-        Me.HomeMenuItem3.MaximumSize = New System.Drawing.Size(500, 44)
-        Me.HomeMenuItem3.MinimumSize = New System.Drawing.Size(50, 44)
-        Me.HomeMenuItem3.Name = "HomeMenuItem3"
-        Me.HomeMenuItem3.Padding = New System.Windows.Forms.Padding(4)
-        Me.HomeMenuItem3.Size = New System.Drawing.Size(285, 44)
-        Me.HomeMenuItem3.TabIndex = 8
+        Me.HmiCloseProgram.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.HmiCloseProgram.BackColor = System.Drawing.Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer))
+        Me.HmiCloseProgram.LabelImage = My.Resources.Resources.times
+        Me.HmiCloseProgram.LabelText = "Close Program"
+        Me.HmiCloseProgram.Location = New System.Drawing.Point(3, 611)
+        Me.HmiCloseProgram.MaximumSize = New System.Drawing.Size(500, 44)
+        Me.HmiCloseProgram.MinimumSize = New System.Drawing.Size(50, 44)
+        Me.HmiCloseProgram.Name = "HmiCloseProgram"
+        Me.HmiCloseProgram.Padding = New System.Windows.Forms.Padding(4)
+        Me.HmiCloseProgram.Size = New System.Drawing.Size(285, 44)
+        Me.HmiCloseProgram.TabIndex = 8
         '
-        'HomeMenuItem2
+        'HmiOpenProject
         '
-        Me.HomeMenuItem2.BackColor = System.Drawing.Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer))
-        Me.HomeMenuItem2.LabelImage = My.Resources.Resources.open
-        Me.HomeMenuItem2.LabelText = "Open Project"
-        Me.HomeMenuItem2.Location = New System.Drawing.Point(6, 54)
-        Me.HomeMenuItem2.MaximumSize = New System.Drawing.Size(500, 44)
-        Me.HomeMenuItem2.MinimumSize = New System.Drawing.Size(50, 44)
-        Me.HomeMenuItem2.Name = "HomeMenuItem2"
-        Me.HomeMenuItem2.Padding = New System.Windows.Forms.Padding(4)
-        Me.HomeMenuItem2.Size = New System.Drawing.Size(282, 44)
-        Me.HomeMenuItem2.TabIndex = 7
+        Me.HmiOpenProject.BackColor = System.Drawing.Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer))
+        Me.HmiOpenProject.LabelImage = My.Resources.Resources.open
+        Me.HmiOpenProject.LabelText = "Open Project"
+        Me.HmiOpenProject.Location = New System.Drawing.Point(6, 54)
+        Me.HmiOpenProject.MaximumSize = New System.Drawing.Size(500, 44)
+        Me.HmiOpenProject.MinimumSize = New System.Drawing.Size(50, 44)
+        Me.HmiOpenProject.Name = "HmiOpenProject"
+        Me.HmiOpenProject.Padding = New System.Windows.Forms.Padding(4)
+        Me.HmiOpenProject.Size = New System.Drawing.Size(282, 44)
+        Me.HmiOpenProject.TabIndex = 7
         '
-        'HomeMenuItem1
+        'HmiNewProject
         '
-        Me.HomeMenuItem1.BackColor = System.Drawing.Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer))
-        Me.HomeMenuItem1.LabelImage = My.Resources.Resources.new_file
-        Me.HomeMenuItem1.LabelText = "New Project"
-        Me.HomeMenuItem1.Location = New System.Drawing.Point(3, 4)
-        Me.HomeMenuItem1.MaximumSize = New System.Drawing.Size(500, 44)
-        Me.HomeMenuItem1.MinimumSize = New System.Drawing.Size(50, 44)
-        Me.HomeMenuItem1.Name = "HomeMenuItem1"
-        Me.HomeMenuItem1.Padding = New System.Windows.Forms.Padding(4)
-        Me.HomeMenuItem1.Size = New System.Drawing.Size(285, 44)
-        Me.HomeMenuItem1.TabIndex = 6
+        Me.HmiNewProject.BackColor = System.Drawing.Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer), CType(CType(30, Byte), Integer))
+        Me.HmiNewProject.LabelImage = My.Resources.Resources.new_file
+        Me.HmiNewProject.LabelText = "New Project"
+        Me.HmiNewProject.Location = New System.Drawing.Point(3, 4)
+        Me.HmiNewProject.MaximumSize = New System.Drawing.Size(500, 44)
+        Me.HmiNewProject.MinimumSize = New System.Drawing.Size(50, 44)
+        Me.HmiNewProject.Name = "HmiNewProject"
+        Me.HmiNewProject.Padding = New System.Windows.Forms.Padding(4)
+        Me.HmiNewProject.Size = New System.Drawing.Size(285, 44)
+        Me.HmiNewProject.TabIndex = 6
         '
         'WindowHeaderDarkMode1
         '
@@ -205,9 +205,9 @@ Partial Class FrmMain
     Friend WithEvents Nav As Krypton.Navigator.KryptonNavigator
     Friend WithEvents KryptonPage1 As Krypton.Navigator.KryptonPage
     Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
-    Friend WithEvents HomeMenuItem3 As HomeMenuItem
-    Friend WithEvents HomeMenuItem2 As HomeMenuItem
-    Friend WithEvents HomeMenuItem1 As HomeMenuItem
+    Friend WithEvents HmiCloseProgram As HomeMenuItem
+    Friend WithEvents HmiOpenProject As HomeMenuItem
+    Friend WithEvents HmiNewProject As HomeMenuItem
     Friend WithEvents WindowHeaderDarkMode1 As WindowHeaderDarkMode
     Friend WithEvents Panel1 As Panel
     Friend WithEvents Panel2 As Panel

@@ -44,7 +44,7 @@ Public Class FrmMain
         End If
     End Sub
 
-    Private Sub HomeMenuItem1_LabelMouseClick(sender As Object, e As EventArgs) Handles HomeMenuItem1.LabelMouseClick
+    Private Sub HmiNewProject_LabelMouseClick(sender As Object, e As EventArgs) Handles HmiNewProject.LabelMouseClick
         Dim newPage As New Krypton.Navigator.KryptonPage
         newPage.Text = "New Project"
         newPage.TextTitle = "New Project"
@@ -62,7 +62,7 @@ Public Class FrmMain
         Me.Nav.SelectedPage = newPage
     End Sub
 
-    Private Sub HomeMenuItem2_LabelMouseClick(sender As Object, e As EventArgs) Handles HomeMenuItem2.LabelMouseClick
+    Private Sub HmiOpenProject_LabelMouseClick(sender As Object, e As EventArgs) Handles HmiOpenProject.LabelMouseClick
         Using ofd As New OpenFileDialog()
             ofd.Filter = "Ixdato Project|*.viktrdb"
             If ofd.ShowDialog() = DialogResult.OK Then
@@ -93,7 +93,7 @@ Public Class FrmMain
         End Using
     End Sub
 
-    Private Sub HomeMenuItem3_LabelMouseClick(sender As Object, e As EventArgs) Handles HomeMenuItem3.LabelMouseClick
+    Private Sub HmiCloseProgram_LabelMouseClick(sender As Object, e As EventArgs) Handles HmiCloseProgram.LabelMouseClick
         Me.Close()
     End Sub
 
