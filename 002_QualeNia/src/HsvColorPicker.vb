@@ -102,7 +102,6 @@ Public Class HsvColorPicker
         _hueBitmap = New Bitmap(HueBarWidth, Height)
         Using g = Graphics.FromImage(_hueBitmap)
             Dim rc As New Rectangle(0, 0, HueBarWidth, Height)
-            Dim cb As ColorBlend
             Dim blend As New ColorBlend(7)
             With blend
                 .Colors = {Color.Red, Color.Yellow, Color.Lime, Color.Cyan, Color.Blue, Color.Magenta, Color.Red}
@@ -110,11 +109,10 @@ Public Class HsvColorPicker
                 ' 360.
                 .Positions = {0F, 0.17F, 0.33F, 0.5F, 0.67F, 0.83F, 1.0F}
             End With
-            cb = blend
 
             ' The 90 degree angle makes the gradient run top to bottom.
             Using br = New LinearGradientBrush(rc, Color.Red, Color.Red, 90.0F)
-                br.InterpolationColors = cb
+                br.InterpolationColors = blend
                 g.FillRectangle(br, rc)
             End Using
         End Using
