@@ -34,7 +34,7 @@ Public Class TableEditorTests
         Dim box = QualeNia.My.MyProject.Forms.FrmMsgBox
         box.Show()
         Try
-            ViewerTests.Invoke(frm, "ToolStripButton3_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "TsbSaveAndClose_Click", Nothing, EventArgs.Empty)
             Return Nothing
         Catch ex As TargetInvocationException When TypeOf ex.InnerException Is InvalidOperationException
             Return box.Label1.Text
@@ -153,7 +153,7 @@ Public Class TableEditorTests
             "  FULLTEXT KEY `ft_name` (`key_name`)," & vbCrLf &
             "  CONSTRAINT `fk_x` FOREIGN KEY (`id`) REFERENCES `other` (`id`)" & vbCrLf &
             ") ENGINE=InnoDB DEFAULT CHARSET=utf8mb4 COLLATE=utf8mb4_unicode_ci;")
-        ViewerTests.Invoke(dlg, "Button1_Click", Nothing, EventArgs.Empty)
+        ViewerTests.Invoke(dlg, "CmdSave_Click", Nothing, EventArgs.Empty)
         Dim t = ViewerTests.Field(Of DbTable)(dlg, "_answer")
         Assert.Equal("orders", t.Name)
         Assert.Equal({"id", "code", "total", "kind", "key_name", "index_no"}, t.Columns.Select(Function(c) c.Name))
@@ -243,15 +243,15 @@ Public Class TableEditorTests
         Using frm As New FrmDDLTableShow()
             frm.Show()
             Assert.Throws(Of InvalidOperationException)(Sub() frm.ShowMe(t))
-            Assert.True(frm.CheckBox1.Visible)
+            Assert.True(frm.ChkIncludeFKs.Visible)
             Assert.Equal(ddl, frm.MySQL_DDL.Text)
-            frm.CheckBox1.Checked = True
+            frm.ChkIncludeFKs.Checked = True
             Assert.Equal(ddl & Environment.NewLine & fk, frm.MySQL_DDL.Text)
-            frm.CheckBox1.Checked = False
+            frm.ChkIncludeFKs.Checked = False
             Assert.Equal(ddl, frm.MySQL_DDL.Text)
             ' Copy with the text cleared copies nothing instead of throwing.
             frm.MySQL_DDL.Text = ""
-            ViewerTests.Invoke(frm, "Button2_Click", Nothing, EventArgs.Empty)
+            ViewerTests.Invoke(frm, "CmdCopy_Click", Nothing, EventArgs.Empty)
         End Using
     End Sub
 

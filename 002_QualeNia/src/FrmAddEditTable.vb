@@ -43,16 +43,16 @@ Partial Public Class FrmAddEditTable
     Friend WithEvents CbCharSet As ToolStripComboBox
     Friend WithEvents ToolStripSeparator13 As ToolStripSeparator
     Friend WithEvents ToolStripDropDownButton1 As ToolStripDropDownButton
-    Friend WithEvents ToolStripMenuItem4 As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem5 As ToolStripMenuItem
+    Friend WithEvents EntitiesToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents EntityUsedPagesToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator14 As ToolStripSeparator
-    Friend WithEvents ToolStripMenuItem6 As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem7 As ToolStripMenuItem
+    Friend WithEvents ParentMenuToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ChildMenuToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator15 As ToolStripSeparator
-    Friend WithEvents ToolStripMenuItem8 As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem9 As ToolStripMenuItem
+    Friend WithEvents SecurityProfileToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SecurityRulesToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator16 As ToolStripSeparator
-    Friend WithEvents ToolStripMenuItem10 As ToolStripMenuItem
+    Friend WithEvents GenericLogToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator18 As ToolStripSeparator
     Friend WithEvents ToolStripLabel6 As ToolStripLabel
     Friend WithEvents TxtTableName As ToolStripTextBox
@@ -64,10 +64,10 @@ Partial Public Class FrmAddEditTable
     Friend WithEvents CbCollation As ToolStripComboBox
     Friend WithEvents SplitContainer1 As SplitContainer
     Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
-    Friend WithEvents ToolStripButton2 As ToolStripButton
+    Friend WithEvents TsbToggleIndexes As ToolStripButton
     Friend WithEvents WindowHeaderDarkMode1 As WindowHeaderDarkMode
     Friend WithEvents ToolStripSeparator7 As ToolStripSeparator
-    Friend WithEvents ToolStripButton4 As ToolStripButton
+    Friend WithEvents TsbResizeColumnsStandardInsert As ToolStripButton
 
     Private _isEditMode As Boolean
     Private _originalTable As DbTable
@@ -76,11 +76,11 @@ Partial Public Class FrmAddEditTable
 
 #Region "Inline Cell Editing"
     ''' <summary>
-    ''' -1 means no cell is being edited, because valid ListView column indexes start at 0. Reset it
-    ''' to -1 when an edit ends so a later event does not act on a column that is no longer being
+    ''' -1 means no cell is being edited, because valid ListView item indexes start at 0. Reset it
+    ''' to -1 when an edit ends so a later event does not act on a row that is no longer being
     ''' edited.
     ''' </summary>
-    Dim CurrentEditingColumn As Integer = -1 ' Suivi de la cellule en cours d'édition
+    Dim CurrentEditingRow As Integer = -1 ' Suivi de la cellule en cours d'édition
 
     Dim IgnoreNextMouseDown As Boolean = False
 #End Region
