@@ -82,7 +82,7 @@ Public Class DatabaseTests
         Using ctl As New MainControl()
             Dim dlg = QualeNia.My.MyProject.Forms.FrmProjectInfo
             Dim edit = Sub(answer As Button)
-                           DesignerFileTests.Answering(Sub() ViewerTests.Invoke(ctl, "ToolStripButton3_Click", Nothing, EventArgs.Empty),
+                           DesignerFileTests.Answering(Sub() ViewerTests.Invoke(ctl, "TsbProjectDatabaseSettings_Click", Nothing, EventArgs.Empty),
                                (dlg, Sub()
                                          dlg.TxtName.Text = "shop"
                                          dlg.TxtDbName.Text = "shop_db"

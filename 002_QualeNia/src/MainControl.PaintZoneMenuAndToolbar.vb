@@ -534,7 +534,7 @@ Partial Public Class MainControl
     End Sub
 
 
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles TsbProjectDatabaseSettings.Click
+    Private Sub TsbProjectDatabaseSettings_Click(sender As Object, e As EventArgs) Handles TsbProjectDatabaseSettings.Click
         ' Sub-tab Project
         FrmProjectInfo.ShowProjectInfo(_project)
 
