@@ -40,7 +40,7 @@ Partial Class MainControl
         Me.ToolStripLabel9 = New System.Windows.Forms.ToolStripLabel()
         Me.TxtSearch = New System.Windows.Forms.ToolStripTextBox()
         Me.TsbSearch = New System.Windows.Forms.ToolStripButton()
-        Me.ToolStripButton2 = New System.Windows.Forms.ToolStripButton()
+        Me.TsbShowHideSearch = New System.Windows.Forms.ToolStripButton()
         Me.KryptonToolStrip2 = New Krypton.Toolkit.KryptonToolStrip()
         Me.TsbAlignToGrid = New System.Windows.Forms.ToolStripButton()
         Me.TsbAutoSpace = New System.Windows.Forms.ToolStripButton()
@@ -175,7 +175,7 @@ Partial Class MainControl
         Me.KryptonToolStrip1.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.KryptonToolStrip1.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
         Me.KryptonToolStrip1.ImageScalingSize = New System.Drawing.Size(32, 32)
-        Me.KryptonToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TsbSave, Me.ToolStripSeparator3, Me.TsbUndo, Me.TsbRedo, Me.ToolStripSeparator4, Me.TsbCut, Me.TsbCopy, Me.TsbPaste, Me.TsbDuplicate, Me.ToolStripSeparator7, Me.TsbSelectAll, Me.TsbSelectInvert, Me.ToolStripSeparator2, Me.TsbCreateTableFromSQL, Me.ToolStripSeparator11, Me.TsbProjectDatabaseSettings, Me.TsbReverseEngeneering, Me.ToolStripSeparator5, Me.TsbDatabaseSync, Me.ToolStripSeparator8, Me.ToolStripButton1, Me.ToolStripSeparator12, Me.ToolStripLabel9, Me.TxtSearch, Me.TsbSearch, Me.ToolStripButton2})
+        Me.KryptonToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TsbSave, Me.ToolStripSeparator3, Me.TsbUndo, Me.TsbRedo, Me.ToolStripSeparator4, Me.TsbCut, Me.TsbCopy, Me.TsbPaste, Me.TsbDuplicate, Me.ToolStripSeparator7, Me.TsbSelectAll, Me.TsbSelectInvert, Me.ToolStripSeparator2, Me.TsbCreateTableFromSQL, Me.ToolStripSeparator11, Me.TsbProjectDatabaseSettings, Me.TsbReverseEngeneering, Me.ToolStripSeparator5, Me.TsbDatabaseSync, Me.ToolStripSeparator8, Me.ToolStripButton1, Me.ToolStripSeparator12, Me.ToolStripLabel9, Me.TxtSearch, Me.TsbSearch, Me.TsbShowHideSearch})
         Me.KryptonToolStrip1.Location = New System.Drawing.Point(50, 0)
         Me.KryptonToolStrip1.Name = "KryptonToolStrip1"
         Me.KryptonToolStrip1.Size = New System.Drawing.Size(1166, 39)
@@ -413,14 +413,14 @@ Partial Class MainControl
         Me.TsbSearch.Size = New System.Drawing.Size(36, 36)
         Me.TsbSearch.Text = "Search on Project"
         '
-        'ToolStripButton2
+        'TsbShowHideSearch
         '
-        Me.ToolStripButton2.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.ToolStripButton2.Image = My.Resources.Resources.add_table
-        Me.ToolStripButton2.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ToolStripButton2.Name = "ToolStripButton2"
-        Me.ToolStripButton2.Size = New System.Drawing.Size(36, 36)
-        Me.ToolStripButton2.Text = "Show/Hide Search Table"
+        Me.TsbShowHideSearch.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.TsbShowHideSearch.Image = My.Resources.Resources.add_table
+        Me.TsbShowHideSearch.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.TsbShowHideSearch.Name = "TsbShowHideSearch"
+        Me.TsbShowHideSearch.Size = New System.Drawing.Size(36, 36)
+        Me.TsbShowHideSearch.Text = "Show/Hide Search Table"
         '
         'KryptonToolStrip2
         '

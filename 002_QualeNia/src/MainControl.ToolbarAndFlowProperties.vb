@@ -691,7 +691,7 @@ Partial Public Class MainControl
     End Sub
 
 
-    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
+    Private Sub TsbShowHideSearch_Click(sender As Object, e As EventArgs) Handles TsbShowHideSearch.Click
         LstSearch.Visible = Not LstSearch.Visible
 
     End Sub

@@ -45,7 +45,7 @@ Partial Public Class MainControl
     Friend WithEvents LstSearch As ListView
     Friend WithEvents ColumnHeader6 As ColumnHeader
     Friend WithEvents ColumnHeader7 As ColumnHeader
-    Friend WithEvents ToolStripButton2 As ToolStripButton
+    Friend WithEvents TsbShowHideSearch As ToolStripButton
     Friend WithEvents ColumnHeader8 As ColumnHeader
 
 #Region "Private Vars"
