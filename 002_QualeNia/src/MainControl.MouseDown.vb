@@ -522,7 +522,7 @@ Partial Public Class MainControl
                 world.X,
                 world.Y,
                 ZoneBoxSize,
-                6) Then
+                ZoneBoxSpacing) Then
 
 
                             ' Переключаем отметку

@@ -471,7 +471,7 @@ Partial Public Class MainControl
                 Using path As New SKPath()
                     ' A side value of 0 takes the left column point; any other value takes the
                     ' right one.
-                    Dim startPt = If(CInt(r.FromSide) = 0, GetColumnLeftPoint(tFrom, r.FromColumnIndex),
+                    Dim startPt = If(r.FromSide = RelationSide.Left, GetColumnLeftPoint(tFrom, r.FromColumnIndex),
                                                    GetColumnRightPoint(tFrom, r.FromColumnIndex))
                     path.MoveTo(startPt)
 
@@ -480,7 +480,7 @@ Partial Public Class MainControl
                         path.LineTo(wp.Position)
                     Next
 
-                    Dim endPt = If(CInt(r.ToSide) = 0, GetColumnLeftPoint(tTo, r.ToColumnIndex),
+                    Dim endPt = If(r.ToSide = RelationSide.Left, GetColumnLeftPoint(tTo, r.ToColumnIndex),
                                                    GetColumnRightPoint(tTo, r.ToColumnIndex))
                     path.LineTo(endPt)
 

@@ -89,7 +89,7 @@ Partial Public Class MainControl
         ' in-progress lines, each drawn over the previous.
         If Notes IsNot Nothing Then
             For Each n In Notes
-                DrawNote(canvas, n, _project, ZoneBoxSize, 6)
+                DrawNote(canvas, n, _project, ZoneBoxSize, ZoneBoxSpacing)
             Next
         End If
 
