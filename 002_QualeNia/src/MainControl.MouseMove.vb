@@ -556,8 +556,7 @@ Partial Public Class MainControl
     ''' Snap(20)=0, Snap(60)=80 and Snap(61)=80.
     ''' </summary>
     Private Function Snap(v As Single) As Single
-        Dim gridSize As Single = BaseGridSize
-        Return CSng(Math.Round(v / gridSize) * gridSize)
+        Return CSng(Math.Round(v / BaseGridSize) * BaseGridSize)
     End Function
 
 End Class
