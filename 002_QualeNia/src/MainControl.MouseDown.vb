@@ -20,7 +20,7 @@ Partial Public Class MainControl
             Case MouseButtons.Right
                 ' The world point of the last right click is kept after the press.
                 _lastRightClickWorldPoint = world
-                Dim rightClickedRelationItem As Boolean = False
+                Dim rightClickedItem As Boolean = False
 
                 For Each zone In _project.ZoneAreas
                     If HitTestZoneTitle(zone, world) Then
@@ -36,7 +36,7 @@ Partial Public Class MainControl
 
                     If HitTestWaypoint(rel, world) <> -1 Then
 
-                        rightClickedRelationItem = True
+                        rightClickedItem = True
 
                     End If
 
@@ -45,7 +45,7 @@ Partial Public Class MainControl
                 For Each rel In _project.Relations
 
                     If HitTestRelation(rel, world, Tables) Then
-                        rightClickedRelationItem = True
+                        rightClickedItem = True
                     End If
 
 
@@ -53,14 +53,14 @@ Partial Public Class MainControl
 
                 For Each table In Tables
                     If table.HitTest(world) Then
-                        rightClickedRelationItem = True
+                        rightClickedItem = True
                     End If
                 Next
                 For Each note In Notes
 
                     Dim b As New SKRect(note.X, note.Y, note.X + note.Width, note.Y + note.Height)
                     If b.Contains(world) Then
-                        rightClickedRelationItem = True
+                        rightClickedItem = True
                     End If
                 Next
 
@@ -81,10 +81,10 @@ Partial Public Class MainControl
                 Next
 
 
-                ' rightClickedRelationItem is set by waypoints, relation lines, tables and notes.
+                ' rightClickedItem is set by waypoints, relation lines, tables and notes.
                 ' When any of them is hit, no menu opens and control falls through to the final
                 ' repaint. A zone title hit does not count.
-                If rightClickedRelationItem = False Then
+                If rightClickedItem = False Then
 
                     Dim hitContainer As FlowContainer = Nothing
 
