@@ -164,7 +164,7 @@ Partial Class MainControl
         Me.TlpMainGrid.Margin = New System.Windows.Forms.Padding(1)
         Me.TlpMainGrid.Name = "TlpMainGrid"
         Me.TlpMainGrid.RowCount = 2
-        Me.TlpMainGrid.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, BaseGridSize))
+        Me.TlpMainGrid.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 40.0!))
         Me.TlpMainGrid.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.TlpMainGrid.Size = New System.Drawing.Size(1216, 680)
         Me.TlpMainGrid.TabIndex = 1
@@ -337,7 +337,7 @@ Partial Class MainControl
         'ToolStripButton1
         '
         Me.ToolStripButton1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ExportImageToolStripMenuItem, Me.ExportAsHTMLToolStripMenuItem, Me.ToolStripMenuItem1, Me.GenerateDBDDLToolStripMenuItem, Me.ToolStripMenuItem2, Me.CreateStandaloneViewerToolStripMenuItem})
-        Me.ToolStripButton1.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ToolStripButton1.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ToolStripButton1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.ToolStripButton1.Image = My.Resources.Resources.export
         Me.ToolStripButton1.ImageTransparentColor = System.Drawing.Color.Magenta
@@ -390,7 +390,7 @@ Partial Class MainControl
         '
         'ToolStripLabel9
         '
-        Me.ToolStripLabel9.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold)
+        Me.ToolStripLabel9.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold)
         Me.ToolStripLabel9.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.ToolStripLabel9.Name = "ToolStripLabel9"
         Me.ToolStripLabel9.Size = New System.Drawing.Size(61, 36)
@@ -399,7 +399,7 @@ Partial Class MainControl
         'TxtSearch
         '
         Me.TxtSearch.BackColor = System.Drawing.Color.Black
-        Me.TxtSearch.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold)
+        Me.TxtSearch.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold)
         Me.TxtSearch.ForeColor = System.Drawing.Color.White
         Me.TxtSearch.Name = "TxtSearch"
         Me.TxtSearch.Size = New System.Drawing.Size(200, 39)
@@ -616,7 +616,7 @@ Partial Class MainControl
         Me.LstSearch.BackColor = System.Drawing.Color.Black
         Me.LstSearch.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.LstSearch.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader6, Me.ColumnHeader7, Me.ColumnHeader8})
-        Me.LstSearch.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LstSearch.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.LstSearch.ForeColor = System.Drawing.Color.White
         Me.LstSearch.FullRowSelect = True
         Me.LstSearch.HideSelection = False
@@ -727,7 +727,7 @@ Partial Class MainControl
         Me.LstTableList.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.LstTableList.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader2})
         Me.LstTableList.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.LstTableList.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold)
+        Me.LstTableList.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold)
         Me.LstTableList.ForeColor = System.Drawing.Color.White
         Me.LstTableList.FullRowSelect = True
         Me.LstTableList.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.None
@@ -759,7 +759,7 @@ Partial Class MainControl
         '
         'ToolStripLabel1
         '
-        Me.ToolStripLabel1.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ToolStripLabel1.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ToolStripLabel1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.ToolStripLabel1.Name = "ToolStripLabel1"
         Me.ToolStripLabel1.Size = New System.Drawing.Size(58, 36)
@@ -808,7 +808,7 @@ Partial Class MainControl
         Me.LstZoneList.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.LstZoneList.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1})
         Me.LstZoneList.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.LstZoneList.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LstZoneList.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.LstZoneList.ForeColor = System.Drawing.Color.White
         Me.LstZoneList.FullRowSelect = True
         Me.LstZoneList.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.None
@@ -840,7 +840,7 @@ Partial Class MainControl
         '
         'ToolStripLabel2
         '
-        Me.ToolStripLabel2.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ToolStripLabel2.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ToolStripLabel2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.ToolStripLabel2.Name = "ToolStripLabel2"
         Me.ToolStripLabel2.Size = New System.Drawing.Size(56, 36)
@@ -925,7 +925,7 @@ Partial Class MainControl
         '
         Me.Label2.AutoSize = True
         Me.Label2.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Label2.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label2.ForeColor = System.Drawing.Color.White
         Me.Label2.Location = New System.Drawing.Point(2, 2)
         Me.Label2.Margin = New System.Windows.Forms.Padding(2)
@@ -938,7 +938,7 @@ Partial Class MainControl
         '
         Me.Label1.AutoSize = True
         Me.Label1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Label1.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label1.ForeColor = System.Drawing.Color.White
         Me.Label1.Location = New System.Drawing.Point(2, 62)
         Me.Label1.Margin = New System.Windows.Forms.Padding(2)
@@ -951,7 +951,7 @@ Partial Class MainControl
         '
         Me.Label3.AutoSize = True
         Me.Label3.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Label3.Font = New System.Drawing.Font("Segoe UI", ZoneBoxSize, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label3.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label3.ForeColor = System.Drawing.Color.White
         Me.Label3.Location = New System.Drawing.Point(2, 247)
         Me.Label3.Margin = New System.Windows.Forms.Padding(2)
@@ -987,7 +987,7 @@ Partial Class MainControl
         Me.TxtNodeText.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.TableLayoutPanel1.SetColumnSpan(Me.TxtNodeText, 2)
         Me.TxtNodeText.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.TxtNodeText.Font = New System.Drawing.Font("Consolas", ZoneBoxSize, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.TxtNodeText.Font = New System.Drawing.Font("Consolas", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TxtNodeText.ForeColor = System.Drawing.Color.White
         Me.TxtNodeText.Location = New System.Drawing.Point(3, 278)
         Me.TxtNodeText.Multiline = True
