@@ -5,7 +5,7 @@ Partial Class MainControl
 
 #End Region
 
-#Region "Canvas274 Drag Variables"
+#Region "Canvas Drag Variables"
 
 #End Region
 
