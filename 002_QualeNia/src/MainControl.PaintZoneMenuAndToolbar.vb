@@ -89,7 +89,7 @@ Partial Public Class MainControl
         ' in-progress lines, each drawn over the previous.
         If Notes IsNot Nothing Then
             For Each n In Notes
-                DrawNote(canvas, n, _project, ZoneBoxSize, 6)
+                DrawNote(canvas, n, _project, ZoneBoxSize, ZoneBoxSpacing)
             Next
         End If
 
@@ -534,7 +534,7 @@ Partial Public Class MainControl
     End Sub
 
 
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles TsbProjectDatabaseSettings.Click
+    Private Sub TsbProjectDatabaseSettings_Click(sender As Object, e As EventArgs) Handles TsbProjectDatabaseSettings.Click
         ' Sub-tab Project
         FrmProjectInfo.ShowProjectInfo(_project)
 
