@@ -347,7 +347,7 @@ Partial Public Class MainControl
         ' --------------------------------------------------
         ' An anchor hovered until now is cleared below, so that alone asks for a repaint.
         Dim anchorHoverChanged As Boolean = _hoverFlowNode IsNot Nothing
-        ' Hover is reset on each move. The first anchor within ZoneBoxSize (12 world units) wins,
+        ' Hover is reset on each move. The first anchor within 12 world units wins,
         ' and all three loops then exit.
         _hoverFlowNode = Nothing
         _hoverFlowAnchor = Ixdato.DatabaseDesigner.Core.FlowAnchor.None
@@ -359,7 +359,7 @@ Partial Public Class MainControl
 
                         ' The radius is in world units, so the on-screen hit area grows and
                         ' shrinks with Zoom.
-                        If SubsAndFunctions.Distance(worldPos, anchorTuple.Item2) <= ZoneBoxSize Then
+                        If SubsAndFunctions.Distance(worldPos, anchorTuple.Item2) <= 12 Then
                             _hoverFlowNode = node
                             _hoverFlowAnchor = anchorTuple.Item1
                             ' This is set whenever an anchor is in range, not only when the
@@ -444,8 +444,8 @@ Partial Public Class MainControl
 
                     ' Sleep Waypoint
                     If My.Computer.Keyboard.ShiftKeyDown Then
-                        ' Shift snapping passes ContainerResizeHandle (10), not BaseGridSize (40).
-                        Dim snapped As SKPoint = SubsAndFunctions.SnapToGrid(worldPos, ContainerResizeHandle)
+                        ' Shift snapping uses a grid of 10, not BaseGridSize (40).
+                        Dim snapped As SKPoint = SubsAndFunctions.SnapToGrid(worldPos, 10)
                         DraggingWaypointRelation.Waypoints(DraggingWaypointIndex).Position = snapped
                     Else
                         DraggingWaypointRelation.Waypoints(DraggingWaypointIndex).Position = New SKPoint(worldPos.X, worldPos.Y)

@@ -523,9 +523,9 @@ Partial Public Class MainControl
             border.IsAntialias = True
 
             Dim r As New SKRect(viewLeft, viewTop, viewLeft + viewWidth, viewTop + viewHeight)
-            ' ZoneBoxSize is reused here as the corner radius, divided by the scale so it stays
+            ' The corner radius of 12 is divided by the scale so it stays
             ' that many pixels on the minimap.
-            c.DrawRoundRect(r, ZoneBoxSize / _miniMapScale, ZoneBoxSize / _miniMapScale, border)
+            c.DrawRoundRect(r, 12 / _miniMapScale, 12 / _miniMapScale, border)
         End Using
     End Sub
 

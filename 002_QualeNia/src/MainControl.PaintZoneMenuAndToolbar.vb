@@ -48,7 +48,7 @@ Partial Public Class MainControl
         ' Shape preview while dragging
         If _tempCutRect.HasValue Then
             Dim r = _tempCutRect.Value
-            Dim rr = ContainerResizeHandle
+            Dim rr = 10.0F
 
             Dim path As New SKPath()
             path.AddRoundRect(r, rr, rr)
@@ -66,7 +66,7 @@ Partial Public Class MainControl
                .Color = SKColors.Orange.WithAlpha(180),
                .StrokeWidth = 2,
                .IsAntialias = True,
-               .PathEffect = SKPathEffect.CreateDash({ZoneBoxSize, 6}, 0)
+               .PathEffect = SKPathEffect.CreateDash({12, 6}, 0)
             }
                 canvas.DrawPath(path, stroke)
                 stroke.PathEffect.Dispose()
@@ -109,13 +109,13 @@ Partial Public Class MainControl
             .Color = SKColors.IndianRed.WithAlpha(80),
             .IsAntialias = True
         }
-                canvas.DrawCircle(anchor, ZoneBarHeight, halo)
+                canvas.DrawCircle(anchor, 18, halo)
             End Using
             Using dot As New SKPaint With {
             .Color = SKColors.IndianRed,
             .IsAntialias = True
         }
-                canvas.DrawCircle(anchor, ContainerResizeHandle, dot)
+                canvas.DrawCircle(anchor, 10, dot)
             End Using
         End If
 
@@ -130,7 +130,7 @@ Partial Public Class MainControl
               .StrokeWidth = 3,
               .IsAntialias = True,
               .Style = SKPaintStyle.Stroke,
-              .PathEffect = SKPathEffect.CreateDash({ContainerResizeHandle, 6}, 0)
+              .PathEffect = SKPathEffect.CreateDash({10, 6}, 0)
               }
                 canvas.DrawLine(startPoint, endPoint, linePaint)
             End Using
@@ -145,7 +145,7 @@ Partial Public Class MainControl
               .StrokeWidth = 3,
               .IsAntialias = True,
               .Style = SKPaintStyle.Stroke,
-              .PathEffect = SKPathEffect.CreateDash({ContainerResizeHandle, 6}, 0)
+              .PathEffect = SKPathEffect.CreateDash({10, 6}, 0)
           }
                 canvas.DrawLine(startPoint, endPoint, linePaint)
             End Using
@@ -215,7 +215,7 @@ Partial Public Class MainControl
               .Color = New SKColor(30, 144, 255, 60),
               .IsAntialias = True
               }
-                canvas.DrawRoundRect(zoneRect, ZoneBoxSize, ZoneBoxSize, selectionFillPaint)
+                canvas.DrawRoundRect(zoneRect, 12, 12, selectionFillPaint)
             End Using
 
             Using selectionStrokePaint As New SKPaint With {
@@ -224,7 +224,7 @@ Partial Public Class MainControl
               .StrokeWidth = 3,
               .IsAntialias = True
               }
-                canvas.DrawRoundRect(zoneRect, ZoneBoxSize, ZoneBoxSize, selectionStrokePaint)
+                canvas.DrawRoundRect(zoneRect, 12, 12, selectionStrokePaint)
             End Using
 
         End If

@@ -272,7 +272,7 @@ Partial Public Class MainControl
 #End Region
 
 #Region "Text FlowNode"
-    Public ReadOnly FontMenu As New SKFont(SKTypeface.Default, NoteResizeHandle, 1.0F, 0.0F) With {.Edging = SKFontEdging.Antialias}
+    Public ReadOnly FontMenu As New SKFont(SKTypeface.Default, 15.0F, 1.0F, 0.0F) With {.Edging = SKFontEdging.Antialias}
 #End Region
 
 #Region "FlowNodes"
