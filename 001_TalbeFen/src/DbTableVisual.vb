@@ -171,10 +171,10 @@ Public Class DbTableVisual
         ' The rectangle is in world units because the surface has already applied scale, zoom and
         ' pan.
         Dim rect = New SKRect(
-        CSng(Table.PositionX),
-        CSng(Table.PositionY),
-        CSng(Table.PositionX + Table.VisualWidth),
-        CSng(Table.PositionY + Table.VisualHeight)
+        Table.PositionX,
+        Table.PositionY,
+        Table.PositionX + Table.VisualWidth,
+        Table.PositionY + Table.VisualHeight
     )
 
 
@@ -194,7 +194,7 @@ Public Class DbTableVisual
 
         ' 2. V? outline xanh ?
         If IsSelected Then
-            Dim selectionColor = CType(SKColors.GreenYellow, SKColor)
+            Dim selectionColor = SKColors.GreenYellow
 
             ' The blur mask spreads the fill beyond the table bounds. Because the background is
             ' drawn over it afterwards, only the halo outside the edges stays visible.
@@ -205,10 +205,10 @@ Public Class DbTableVisual
     }
 
                 Dim rectOutline As New SKRect(
-            CSng(Table.PositionX),
-            CSng(Table.PositionY),
-            CSng(Table.PositionX + Table.VisualWidth),
-            CSng(Table.PositionY + Table.VisualHeight)
+            Table.PositionX,
+            Table.PositionY,
+            Table.PositionX + Table.VisualWidth,
+            Table.PositionY + Table.VisualHeight
         )
 
                 canvas.DrawRoundRect(rectOutline, 3, 3, outlinePaint)
@@ -243,8 +243,8 @@ Public Class DbTableVisual
             Dim totalHeight = lines.Length * lineHeight + padding * 2
 
             ' Tính v? trí popup
-            Dim popupX = CSng(Table.PositionX - (totalWidth - 14))
-            Dim popupY = CSng(Table.PositionY)
+            Dim popupX = Table.PositionX - (totalWidth - 14)
+            Dim popupY = Table.PositionY
             ' This is stored for hover tests elsewhere. It is updated only while the popup is
             ' drawn and keeps its last value otherwise.
             CommentPopupRect = New SKRect(popupX, popupY, popupX + totalWidth, popupY + totalHeight)
