@@ -287,9 +287,9 @@ Public Class DbTableVisual
         _isFlashing = True
     End Sub
     Public Function GetColumnAnchorPoint(columnIndex As Integer, isLeft As Boolean) As SKPoint
-        ' 22 equals RowHeight, and 22 \ 2 = 11 is the row's vertical middle. For example, column 2
+        ' RowHeight / 2 = 11 is the row's vertical middle. For example, column 2
         ' gives PositionY + 28 + 44 + 11.
-        Dim cy = Table.PositionY + HeaderHeight + (columnIndex * 22) + (22 \ 2)
+        Dim cy = Table.PositionY + HeaderHeight + (columnIndex * RowHeight) + (RowHeight / 2)
         Dim cx = If(isLeft, Table.PositionX, Table.PositionX + Table.VisualWidth)
         Return New SKPoint(cx, cy)
     End Function
@@ -304,7 +304,7 @@ Public Class DbTableVisual
         ' CInt rounds to nearest before the integer division. A point within half a unit of a
         ' row's bottom edge therefore maps to the next row. Only Y is checked here; HitTestRow
         ' checks the horizontal bounds first.
-        Dim index = CInt(localY - HeaderHeight) \ 22
+        Dim index = CInt(localY - HeaderHeight) \ RowHeight
 
         If index < 0 OrElse index >= Table.Columns.Count Then Return -1
 
@@ -603,7 +603,7 @@ Public Class DbTableVisual
         End If
         ' Header background (có bo góc trên nhưng nh? góc hon ?? h?i hòa)
         Using headerPath = New SKPath()
-            Dim radius = 8.0F
+            Dim radius = CornerRadius
 
             ' Only the top corners are rounded, with radius 8 to match CornerRadius, so the
             ' header's bottom edge meets the first row squarely.
