@@ -70,7 +70,7 @@ Public Class DbDesignerSurface
     Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
         MyBase.OnMouseMove(e)
         Dim worldPt = ScreenToWorld(New SKPoint(e.X, e.Y))
-        Dim selectionChanged As Boolean = False
+        Dim needsRepaint As Boolean = False
         Dim anyRowHovered As Boolean = False
 
         For Each tbl In Tables
@@ -80,13 +80,13 @@ Public Class DbDesignerSurface
             ' movement does not redraw.
             If newRow <> prevRow Then
                 tbl.HoveredRowIndex = newRow
-                selectionChanged = True
+                needsRepaint = True
             End If
             If newRow >= 0 Then anyRowHovered = True
 
         Next
 
-        If selectionChanged Then
+        If needsRepaint Then
 
 
             Invalidate()

@@ -874,9 +874,9 @@ Public Class MainControl
                     ' rounding never accumulates. Because Offset is in screen units, the pan
                     ' follows the mouse 1:1 at any zoom. For example, starting at (100,100) with
                     ' Offset (0,0) and moving to (130,90) gives Offset (30,-10).
-                    Dim d_X = e.X - PanStartScreen.X
-                    Dim d_Y = e.Y - PanStartScreen.Y
-                    Offset = New SKPoint(PanStartOffset.X + d_X, PanStartOffset.Y + d_Y)
+                    Dim dx = e.X - PanStartScreen.X
+                    Dim dy = e.Y - PanStartScreen.Y
+                    Offset = New SKPoint(PanStartOffset.X + dx, PanStartOffset.Y + dy)
 
                     InvalidateAllPanels(_skControl)
                     Exit Sub

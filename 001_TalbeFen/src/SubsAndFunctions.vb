@@ -844,8 +844,8 @@ Public Module SubsAndFunctions
         Next
     End Sub
     Public Function HasSelectedRelations(_project As DbProject) As Boolean
-        For Each w In _project.Relations
-            If w.IsSelected Then Return True
+        For Each r In _project.Relations
+            If r.IsSelected Then Return True
         Next
         Return False
     End Function
