@@ -4,7 +4,6 @@ Option Explicit On
 Imports System.Collections.Generic
 Imports Newtonsoft.Json
 Imports SkiaSharp
-Imports TalbeFen.Ixdato.DatabaseDesigner.ObjectsManagement
 
 Namespace Ixdato.DatabaseDesigner.Core
 
