@@ -417,7 +417,6 @@ Public Module SubsAndFunctions
 
     Public Sub DrawFlowContainers(canvas As SKCanvas, _project As DbProject, font As SKFont, ContainerResizeHandle As Single)
         If _project Is Nothing OrElse _project.FlowContainers Is Nothing Then Exit Sub
-        Dim ContainerCornerRadius As Single = ContainerResizeHandle
         For Each con In _project.FlowContainers
 
             ' --- Container rectangle ---
