@@ -417,7 +417,6 @@ Public Module SubsAndFunctions
 
     Public Sub DrawFlowContainers(canvas As SKCanvas, _project As DbProject, font As SKFont, ContainerResizeHandle As Single)
         If _project Is Nothing OrElse _project.FlowContainers Is Nothing Then Exit Sub
-        Dim ContainerCornerRadius As Single = ContainerResizeHandle
         For Each con In _project.FlowContainers
 
             ' --- Container rectangle ---
@@ -844,8 +843,8 @@ Public Module SubsAndFunctions
         Next
     End Sub
     Public Function HasSelectedRelations(_project As DbProject) As Boolean
-        For Each w In _project.Relations
-            If w.IsSelected Then Return True
+        For Each r In _project.Relations
+            If r.IsSelected Then Return True
         Next
         Return False
     End Function
