@@ -78,10 +78,9 @@ Public Class MainControl
     Private Const ZoneBoxSpacing As Single = 6.0F    ' space between color squares
 #Region "Drawing Relations"
     ''' <summary>
-    ''' The text size is taken from NoteResizeHandle (15), so changing that constant also changes
-    ''' the size of the flow and container text.
+    ''' The font of the flow and container text, 15 units high.
     ''' </summary>
-    Private FontMenu As New SKFont(SKTypeface.Default, NoteResizeHandle, 1.0F, 0.0F) With {.Edging = SKFontEdging.Antialias}
+    Private FontMenu As New SKFont(SKTypeface.Default, 15.0F, 1.0F, 0.0F) With {.Edging = SKFontEdging.Antialias}
 
     Private ReadOnly _arrowPath As New SKPath()
     Private ReadOnly _measure As New SKPathMeasure()
@@ -453,16 +452,14 @@ Public Class MainControl
             .Color = SKColors.IndianRed.WithAlpha(80),   ' transparent red fill
             .IsAntialias = True
         }
-                ' The radii reuse ZoneBarHeight (18) and ContainerResizeHandle (10), so changing
-                ' those constants also resizes this hover marker.
-                canvas.DrawCircle(anchor, ZoneBarHeight, fill)
+                canvas.DrawCircle(anchor, 18, fill)
             End Using
 
             Using ring As New SKPaint With {
             .Color = SKColors.IndianRed,
             .IsAntialias = True
         }
-                canvas.DrawCircle(anchor, ContainerResizeHandle, ring)
+                canvas.DrawCircle(anchor, 10, ring)
             End Using
         End If
 
@@ -476,7 +473,7 @@ Public Class MainControl
        .StrokeWidth = 3,
        .IsAntialias = True,
        .Style = SKPaintStyle.Stroke,
-       .PathEffect = SKPathEffect.CreateDash({ContainerResizeHandle, 6}, 0)
+       .PathEffect = SKPathEffect.CreateDash({10, 6}, 0)
    }
                 canvas.DrawLine(startPt, current, dashPaint)
             End Using
@@ -492,7 +489,7 @@ Public Class MainControl
             .StrokeWidth = 3,
             .IsAntialias = True,
             .Style = SKPaintStyle.Stroke,
-            .PathEffect = SKPathEffect.CreateDash({ContainerResizeHandle, 6}, 0)
+            .PathEffect = SKPathEffect.CreateDash({10, 6}, 0)
         }
                 canvas.DrawLine(startPt, current, dashPaint)
             End Using
