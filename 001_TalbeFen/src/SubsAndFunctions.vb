@@ -244,23 +244,11 @@ Public Module SubsAndFunctions
                         Dim p1 As SKPoint = GetFlowNodeAnchor(fromNode, c.FromAnchor)
                         Dim p2 As SKPoint = GetFlowNodeAnchor(toNode, c.ToAnchor)
 
-                        ' Offset points a bit away from the node for visibility
-                        Dim o1 As SKPoint = ApplyAnchorOffset(p1, c.FromAnchor)
+                        ' Offset point a bit away from the target node, for the arrow's direction
                         Dim o2 As SKPoint = ApplyAnchorOffset(p2, c.ToAnchor)
 
-                        ' Start building the connection path
-                        Dim path As New SKPath()
-                        path.MoveTo(p1)
-                        path.LineTo(o1)
-
-                        ' Orthogonal path between offset points
-                        Dim orthoPath As SKPath = BuildOrthogonalPath(o1, c.FromAnchor, o2, c.ToAnchor, _project)
-                        ' Extend keeps stub and route one contour, which DrawDecisionLabel measures.
-                        path.AddPath(orthoPath, SKPathAddMode.Extend)
-                        orthoPath.Dispose()
-
-                        path.LineTo(o2)
-                        path.LineTo(p2)
+                        ' The connection path: stubs and the orthogonal path between them
+                        Dim path = BuildFlowConnectionPath(p1, c.FromAnchor, p2, c.ToAnchor, _project)
 
                         ' Draw the path
                         canvas.DrawPath(path, arp)
@@ -297,6 +285,25 @@ Public Module SubsAndFunctions
             Case FlowAnchor.Bottom : Return New SKPoint(p.X, p.Y + offset)
             Case Else : Return p
         End Select
+    End Function
+
+    ''' <summary>
+    ''' A flow connection as it is drawn and hit-tested: a stub from each anchor to its offset
+    ''' point, with the orthogonal path between them. Extend keeps stub and route one contour,
+    ''' which DrawDecisionLabel measures. The caller disposes the path.
+    ''' </summary>
+    Public Function BuildFlowConnectionPath(p1 As SKPoint, side1 As FlowAnchor, p2 As SKPoint, side2 As FlowAnchor, _project As DbProject) As SKPath
+        Dim o1 = ApplyAnchorOffset(p1, side1)
+        Dim o2 = ApplyAnchorOffset(p2, side2)
+        Dim path As New SKPath()
+        path.MoveTo(p1)
+        path.LineTo(o1)
+        Using route = BuildOrthogonalPath(o1, side1, o2, side2, _project)
+            path.AddPath(route, SKPathAddMode.Extend)
+        End Using
+        path.LineTo(o2)
+        path.LineTo(p2)
+        Return path
     End Function
 
     Public Function BuildOrthogonalPath(p1 As SKPoint, side1 As FlowAnchor, p2 As SKPoint, side2 As FlowAnchor, _project As DbProject) As SKPath
@@ -1031,16 +1038,8 @@ Public Module SubsAndFunctions
         Dim p1 = GetFlowNodeAnchor(fromNode, c.FromAnchor)
         Dim p2 = GetFlowNodeAnchor(toNode, c.ToAnchor)
 
-        ' The path as DrawFlowConnections draws it: stubs to the offset points, with the
-        ' orthogonal path between them
-        Dim o1 = ApplyAnchorOffset(p1, c.FromAnchor)
-        Dim o2 = ApplyAnchorOffset(p2, c.ToAnchor)
-        Dim path As New SKPath()
-        path.MoveTo(p1) : path.LineTo(o1)
-        Using route = BuildOrthogonalPath(o1, c.FromAnchor, o2, c.ToAnchor, _project)
-            path.AddPath(route)
-        End Using
-        path.LineTo(o2) : path.LineTo(p2)
+        ' The path as DrawFlowConnections draws it
+        Dim path = BuildFlowConnectionPath(p1, c.FromAnchor, p2, c.ToAnchor, _project)
 
 
         ' Create hit area path with stroke width
@@ -1051,6 +1050,7 @@ Public Module SubsAndFunctions
     }
             Using outline As New SKPath()
                 stroke.GetFillPath(path, outline)
+                path.Dispose()
                 Return outline.Contains(world.X, world.Y)
             End Using
         End Using

@@ -407,29 +407,12 @@ Public Module SubsAndFunctions
                         Dim fromPoint = GetFlowNodeAnchor(fromNode, c.FromAnchor)
                         Dim toPoint = GetFlowNodeAnchor(toNode, c.ToAnchor)
 
-                        ' -----------------------------
-                        ' Start-offset
-                        ' -----------------------------
-                        Dim startOffset = ApplyAnchorOffset(fromPoint, c.FromAnchor)
                         Dim endOffset = ApplyAnchorOffset(toPoint, c.ToAnchor)
 
                         ' -----------------------------
                         ' Construct path
                         ' -----------------------------
-                        Dim path As New SKPath()
-                        path.MoveTo(fromPoint)
-                        path.LineTo(startOffset)
-
-                        ' Add orthogonal routing
-                        Dim midPath = BuildOrthogonalPath(startOffset, c.FromAnchor, endOffset, c.ToAnchor, _project)
-                        ' BuildOrthogonalPath adds its own 20-unit step past startOffset, so the
-                        ' route runs 40 units straight out from the node before it first bends.
-                        ' Extend keeps stub and route one contour, which DrawDecisionLabel measures.
-                        path.AddPath(midPath, SKPathAddMode.Extend)
-                        midPath.Dispose()
-
-                        path.LineTo(endOffset)
-                        path.LineTo(toPoint)
+                        Dim path = BuildFlowConnectionPath(fromPoint, c.FromAnchor, toPoint, c.ToAnchor, _project)
 
                         ' -----------------------------
                         ' Draw line
@@ -498,6 +481,29 @@ Public Module SubsAndFunctions
             Case Else
                 Return p
         End Select
+    End Function
+
+    ''' <summary>
+    ''' A flow connection as it is drawn and hit-tested: a stub from each anchor to its offset
+    ''' point, with the orthogonal route between them. Extend keeps stub and route one contour,
+    ''' which DrawDecisionLabel measures. The caller disposes the path.
+    ''' </summary>
+    Public Function BuildFlowConnectionPath(fromPoint As SKPoint, fromAnchor As Ixdato.DatabaseDesigner.Core.FlowAnchor,
+                                            toPoint As SKPoint, toAnchor As Ixdato.DatabaseDesigner.Core.FlowAnchor,
+                                            _project As DbProject) As SKPath
+        Dim startOffset = ApplyAnchorOffset(fromPoint, fromAnchor)
+        Dim endOffset = ApplyAnchorOffset(toPoint, toAnchor)
+        Dim path As New SKPath()
+        path.MoveTo(fromPoint)
+        path.LineTo(startOffset)
+        ' BuildOrthogonalPath adds its own 20-unit step past startOffset, so the route runs 40
+        ' units straight out from the node before it first bends.
+        Using route = BuildOrthogonalPath(startOffset, fromAnchor, endOffset, toAnchor, _project)
+            path.AddPath(route, SKPathAddMode.Extend)
+        End Using
+        path.LineTo(endOffset)
+        path.LineTo(toPoint)
+        Return path
     End Function
     ''' <summary>
     ''' This builds the middle of a flow connection route with only horizontal and vertical legs. It
@@ -2382,16 +2388,8 @@ Public Module SubsAndFunctions
         Dim fromPoint = GetFlowNodeAnchor(fromNode, c.FromAnchor)
         Dim toPoint = GetFlowNodeAnchor(toNode, c.ToAnchor)
 
-        ' 3) Build the path as DrawFlowConnections draws it: stubs to the offset points, with the
-        '    orthogonal route between them
-        Dim startOffset = ApplyAnchorOffset(fromPoint, c.FromAnchor)
-        Dim endOffset = ApplyAnchorOffset(toPoint, c.ToAnchor)
-        Dim orthPath As New SKPath()
-        orthPath.MoveTo(fromPoint) : orthPath.LineTo(startOffset)
-        Using route = BuildOrthogonalPath(startOffset, c.FromAnchor, endOffset, c.ToAnchor, _project)
-            orthPath.AddPath(route)
-        End Using
-        orthPath.LineTo(endOffset) : orthPath.LineTo(toPoint)
+        ' 3) Build the path as DrawFlowConnections draws it
+        Dim orthPath = BuildFlowConnectionPath(fromPoint, c.FromAnchor, toPoint, c.ToAnchor, _project)
 
         ' 4) Kreiraj "stroke" path za hit test
         Using paint As New SKPaint With {
@@ -2403,6 +2401,7 @@ Public Module SubsAndFunctions
             ' of its route.
             Using strokePath As New SKPath()
                 paint.GetFillPath(orthPath, strokePath)
+                orthPath.Dispose()
 
                 ' 5) Proveri da li world tačka pogađa path
                 Return strokePath.Contains(world.X, world.Y)
