@@ -122,18 +122,11 @@ Public Class FrmAddFrmSQL
 
         ' 1) Mēģinām atrast "KEY X (col1, col2)"
         Dim upper = line.ToUpperInvariant()
-        ' "KEY " or "INDEX " must be followed by a space, so "UNIQUE (a)" falls back to the
-        ' default name; the name follows whichever of the two comes first.
-        Dim keyIndex = upper.IndexOf("KEY ")
-        Dim keyLength = 4
-        Dim indexPos = upper.IndexOf("INDEX ")
-        If indexPos <> -1 AndAlso (keyIndex = -1 OrElse indexPos < keyIndex) Then
-            keyIndex = indexPos
-            keyLength = 6
-        End If
-        If keyIndex <> -1 Then
+        ' "UNIQUE (a)" has neither "KEY " nor "INDEX " and falls back to the default name.
+        Dim nameStart = IndexNameStart(upper)
+        If nameStart <> -1 Then
             ' Aiz KEY seko iespējams indeksa nosaukums
-            Dim afterKey = line.Substring(keyIndex + keyLength).Trim()
+            Dim afterKey = line.Substring(nameStart).Trim()
             If afterKey.StartsWith("`") Then
                 ' Nem izņemot escape rakstzīmes ``
                 Dim idx2 = afterKey.IndexOf("`"c, 1)
@@ -341,6 +334,17 @@ Public Class FrmAddFrmSQL
             Next
         Next
     End Sub
+    ''' <summary>
+    ''' Where an index item's name starts: right after whichever of "KEY " and "INDEX " comes
+    ''' first in the upper-cased item (each must be followed by a space), or -1 with neither.
+    ''' </summary>
+    Private Function IndexNameStart(upper As String) As Integer
+        Dim keyPos = upper.IndexOf("KEY ")
+        Dim indexPos = upper.IndexOf("INDEX ")
+        If indexPos <> -1 AndAlso (keyPos = -1 OrElse indexPos < keyPos) Then Return indexPos + "INDEX ".Length
+        Return If(keyPos = -1, -1, keyPos + "KEY ".Length)
+    End Function
+
     Private Sub ParseIndex(line As String, table As DbTable, Optional kind As QualeNia.Ixdato.DatabaseDesigner.Core.IndexType = QualeNia.Ixdato.DatabaseDesigner.Core.IndexType.Index)
 
         If table Is Nothing Then Exit Sub
@@ -351,16 +355,9 @@ Public Class FrmAddFrmSQL
         }
 
         Dim upper = line.ToUpperInvariant()
-        Dim keyPos = upper.IndexOf("KEY ")
-        Dim keyLength = 4
-        ' The name follows whichever keyword comes first, KEY or INDEX.
-        Dim indexPos = upper.IndexOf("INDEX ")
-        If indexPos <> -1 AndAlso (keyPos = -1 OrElse indexPos < keyPos) Then
-            keyPos = indexPos
-            keyLength = 6
-        End If
-        If keyPos <> -1 Then
-            Dim afterKey = line.Substring(keyPos + keyLength).Trim()
+        Dim nameStart = IndexNameStart(upper)
+        If nameStart <> -1 Then
+            Dim afterKey = line.Substring(nameStart).Trim()
             If afterKey.StartsWith("`") Then
                 Dim i = afterKey.IndexOf("`"c, 1)
                 If i > 0 Then index.Name = afterKey.Substring(1, i - 1).Trim()
